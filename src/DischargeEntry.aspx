@@ -10,6 +10,9 @@
     <link href="../css/EMRStyle.css" rel="stylesheet" type="text/css" />
     <link href="../jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css" rel="stylesheet" />
 
+    <script src="../Script/jquery.js"></script>
+    <script src="../Script/jquery-ui.js"></script>
+    <script src="../Script/datetimepicker.js"></script>
     <script src="../Script/Discharge.js" type="text/javascript"></script>
     <link href="../CSS/LaundryStyle.css" rel="stylesheet" type="text/css" />
     <link href="../CSS/jquery.datetimepicker.css" rel="stylesheet" type="text/css" />
@@ -315,6 +318,7 @@
                 <asp:AsyncPostBackTrigger ControlID="btCancel" EventName="ServerClick" />
             </Triggers>
         </asp:UpdatePanel>
+        <div id="divPendingAlert" style="display: none;"></div>
     </form>
 </body>
 </html>

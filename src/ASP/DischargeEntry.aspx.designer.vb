@@ -1545,8 +1545,8 @@ Public Class ip_dischargeentry_aspx
         UPDpanel = ctrl
         ctrl.ContentTemplate = New CompiledTemplateBuilder(New BuildTemplateMethod(AddressOf Me.__BuildControl__control11))
         ctrl.ID = "UPDpanel"
-        Dim accessor As IAttributeAccessor = ctrl
-        accessor.SetAttribute("style", "width : 100%; height: 100%; box-sizing: border-box;")
+        Dim accessor As IAttributeAccessor = TryCast(CObj(ctrl), IAttributeAccessor)
+        If accessor IsNot Nothing Then accessor.SetAttribute("style", "width : 100%; height: 100%; box-sizing: border-box;")
         Me.__BuildControl__control51(ctrl.Triggers)
         Return ctrl
     End Function
