@@ -109,3 +109,15 @@ insert into theatrebooking values
   ('TB4001', 'SR3001', 'T1', now() - interval '4 days', now() - interval '5 days', now() - interval '4 days' + interval '2 hours', 'D02', 'N'),
   ('TB4002', 'SR3004', 'T2', now() + interval '1 days', now() - interval '2 days', now() + interval '1 days' + interval '1 hour', 'D02', 'N');
 insert into kot values ('KOT501', 'IP0002', now() - interval '1 days', 'P'), ('KOT502', 'IP0002', now() - interval '3 days', 'C');
+
+-- P0015's pending requests are there to be cancelled.
+insert into drugreq values
+  ('DR1009', 'P', 'IP0015', now() - interval '1 days', 'U001', 'O1', 'P', null, null),
+  ('DR1010', 'M', 'IP0015', now() - interval '1 days', 'U001', 'O1', 'P', null, null);
+insert into drugreqdet values ('DR1009', 'B5009', 'Aspirin 75 mg', 30), ('DR1010', 'B5010', 'Aspirin 75 mg', 5);
+insert into procreq values ('PR2005', 'IP0015', now() - interval '1 days', 'U001', 'O1', 'P', null, null);
+insert into procreqdet values ('PR2005', 'B6005', 'Thyroid Profile', 1);
+insert into surgeryreq values
+  ('SR3006', 'IP0015', now() - interval '1 days', 'Hip Replacement', now() + interval '4 days', 'D02', 'U001', 'O1', 'H', 'R', null, null, null),
+  ('SR3007', 'IP0015', now() - interval '2 days', 'Gall Bladder Removal', now() + interval '2 days', 'D02', 'U001', 'O1', 'L', 'S', null, null, null);
+insert into theatrebooking values ('TB4003', 'SR3007', 'T1', now() + interval '2 days', now() - interval '1 days', now() + interval '2 days' + interval '2 hours', 'D02', 'N');

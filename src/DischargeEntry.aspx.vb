@@ -76,10 +76,10 @@ Partial Class IP_DischargeEntry
 
                 End If
                 hidCdate.Value = DateTime.Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
-                If Not Request("FBRequest") = "Y" Then
+                If Not Request("FBRequest") = "Y" And tvwDischarge.Nodes.Count > 4 Then
                     ' Runs only on first load and depends on the tree's node order: the fifth
-                    ' top-level node is removed unless FBRequest=Y. With fewer than five nodes
-                    ' this throws, and the catch skips the rest of Page_Load.
+                    ' top-level node is removed unless FBRequest=Y, unless SearchPatient's
+                    ' ClearTreeNodes has removed it already.
                     tvwDischarge.Nodes.RemoveAt(4)
                 End If
             End If
