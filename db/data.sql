@@ -41,7 +41,9 @@ insert into patient values
   ('P0013', '01', 'Omar Khan', '11 Spice Lane', 'Bazaar Road', 'Mattancherry', 'Ernakulam', '01', '682002', '9000000013', 'Indian', '02', 'M', 38, 2, 2, 'RE1'),
   ('P0014', '01', 'Vijay Pillai', '19 Elm Street', 'Station Road', 'Thrissur', 'Thrissur', '01', '680001', '9000000014', 'Indian', '01', 'M', 60, 1, 1, 'RE1'),
   ('P0015', '02', 'Rekha Iyer', '27 Mango Lane', 'Mall Road', 'Edappally', 'Ernakulam', '01', '682024', '9000000015', 'Indian', '03', 'F', 70, 0, 20, 'RE1'),
-  ('P0016', '01', 'Arjun Nair', '40 Harbour View', 'Willingdon Island', 'Kochi', 'Ernakulam', '01', '682003', '9000000016', 'Indian', '02', 'M', 27, 3, 3, 'RE1');
+  ('P0016', '01', 'Arjun Nair', '40 Harbour View', 'Willingdon Island', 'Kochi', 'Ernakulam', '01', '682003', '9000000016', 'Indian', '02', 'M', 27, 3, 3, 'RE1'),
+  ('P0018', '02', 'Meena Joseph', '15 Canal View', 'Boat Jetty Road', 'Ernakulam', 'Ernakulam', '01', '682011', '9000000018', 'Indian', '01', 'F', 44, 1, 8, 'RE1'),
+  ('P0017', '01', 'Kiran Das', '8 Temple Street', 'Park Road', 'Kaloor', 'Ernakulam', '01', '682017', '9000000017', 'Indian', '02', 'M', 58, 4, 4, 'RE1');
 
 -- Admissions. P0008 has none. P0006, P0007, P0012, P0013 and P0016 are discharged already.
 insert into ipadmission (ip_no, pt_no, mh_code, ipd_date, do_code, bd_code, rc_code, ns_code, rs_code, ipc_custapprovalno, ipd_custapprovaldt, ipd_disc, ipc_status, ipc_disdocode, ipc_disus_code)
@@ -52,13 +54,14 @@ select 'IP' || substr(pt_no, 2), pt_no, mh, date_trunc('second', now()) - (days 
 from (values ('P0001', 'H1', 5, 'B101', null), ('P0002', 'H1', 6, 'B102', null), ('P0003', 'H1', 4, 'B103', null), ('P0004', 'H1', 7, 'B104', null),
              ('P0005', 'H1', 3, 'B105', null), ('P0006', 'H1', 9, 'B106', 'R'), ('P0007', 'H1', 8, 'B107', 'E'), ('P0009', 'H1', 2, 'B109', null),
              ('P0010', 'H1', 4, 'B110', null), ('P0011', 'H2', 3, 'B111', null), ('P0012', 'H1', 10, 'B112', 'R'), ('P0013', 'H1', 6, 'B113', 'Q'),
-             ('P0014', 'H1', 5, 'B114', null), ('P0015', 'H1', 5, 'B115', null), ('P0016', 'H1', 9, 'B116', 'R')) a(pt_no, mh, days, bed, status);
+             ('P0014', 'H1', 5, 'B114', null), ('P0015', 'H1', 5, 'B115', null), ('P0016', 'H1', 9, 'B116', 'R'), ('P0017', 'H1', 6, 'B117', null), ('P0018', 'H1', 2, 'B118', null)) a(pt_no, mh, days, bed, status);
 update bed set bdc_status = 'O' where bd_code in (select bd_code from ipadmission where ipd_disc is null);
 
--- Room allocations: open while admitted, released with type D on discharge. P0001 moved beds once.
+-- Room allocations: open while admitted, released with type D on discharge. P0001 and P0017 moved beds once.
 insert into rmall select 'RM' || substr(ip_no, 3), ip_no, bd_code, ipd_date, case when ipd_disc is null then null else 'D' end, ipd_disc from ipadmission;
-update rmall set rmd_occupdate = rmd_occupdate + interval '1 day' where ip_no = 'IP0001';
-insert into rmall select 'RM0001A', 'IP0001', 'B120', ipd_date, 'T', ipd_date + interval '1 day' from ipadmission where ip_no = 'IP0001';
+update rmall set rmd_occupdate = rmd_occupdate + interval '1 day' where ip_no in ('IP0001', 'IP0017');
+insert into rmall select 'RM' || substr(ip_no, 3) || 'A', ip_no, case when ip_no = 'IP0001' then 'B120' else 'B119' end, ipd_date, 'T', ipd_date + interval '1 day'
+from ipadmission where ip_no in ('IP0001', 'IP0017');
 
 -- Deaths: P0009 died during the admission; P0007's death entry was started in OP.
 insert into deathregister (dr_slno, pt_no, ip_no, ptc_ptname, drd_death, drc_mhcode, us_code, drc_source) values
