@@ -27,7 +27,9 @@ cp src/web.config "$SITE/"
 cp src/Script/Discharge.js "$SITE/Script/"
 cp node_modules/jquery/dist/jquery.min.js "$SITE/Script/jquery.js"
 cp node_modules/jquery-ui-dist/jquery-ui.min.js "$SITE/Script/jquery-ui.js"
-cp node_modules/jquery-datetimepicker/build/jquery.datetimepicker.full.min.js "$SITE/Script/datetimepicker.js"
+# The picker with the date formatter it depends on (the one its full build bundles reads 03 PM as 14:00).
+cat node_modules/php-date-formatter/js/php-date-formatter.min.js node_modules/jquery-mousewheel/jquery.mousewheel.js \
+    node_modules/jquery-datetimepicker/build/jquery.datetimepicker.min.js > "$SITE/Script/datetimepicker.js"
 cp node_modules/jquery-ui-dist/jquery-ui.min.css "$SITE/jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css"
 cp -r node_modules/jquery-ui-dist/images "$SITE/jqueryui/css/cupertino/"
 cp node_modules/jquery-datetimepicker/build/jquery.datetimepicker.min.css "$SITE/CSS/jquery.datetimepicker.css"

@@ -23,7 +23,7 @@ insert into nursestation values ('NS1', 'Station 1');
 insert into admitreason values ('RS1', 'Observation'), ('RS2', 'Surgery');
 insert into outlet values ('O1', 'Main Pharmacy', 'Central Pharmacy'), ('O2', 'Ward Store', 'Ward Pharmacy');
 insert into theatre values ('T1', 'Theatre 1'), ('T2', 'Theatre 2');
-insert into bed select 'B' || n, 'Bed ' || n, 'RC1', 'NS1', 'V' from generate_series(101, 120) n;
+insert into bed select 'B' || n, 'Bed ' || n, 'RC1', 'NS1', 'V' from generate_series(101, 130) n;
 
 insert into patient values
   ('P0001', '01', 'John Mathew', '12 Palm Street', 'MG Road', 'Kadavanthra', 'Ernakulam', '01', '682020', '9000000001', 'Indian', '01', 'M', 54, 2, 3, 'RE1'),
@@ -43,6 +43,8 @@ insert into patient values
   ('P0015', '02', 'Rekha Iyer', '27 Mango Lane', 'Mall Road', 'Edappally', 'Ernakulam', '01', '682024', '9000000015', 'Indian', '03', 'F', 70, 0, 20, 'RE1'),
   ('P0016', '01', 'Arjun Nair', '40 Harbour View', 'Willingdon Island', 'Kochi', 'Ernakulam', '01', '682003', '9000000016', 'Indian', '02', 'M', 27, 3, 3, 'RE1'),
   ('P0018', '02', 'Meena Joseph', '15 Canal View', 'Boat Jetty Road', 'Ernakulam', 'Ernakulam', '01', '682011', '9000000018', 'Indian', '01', 'F', 44, 1, 8, 'RE1'),
+  ('P0019', '01', 'Joseph Antony', '22 Fort Road', 'Beach Road', 'Fort Kochi', 'Ernakulam', '01', '682001', '9000000019', 'Indian', '03', 'M', 66, 2, 2, 'RE1'),
+  ('P0020', '02', 'Sara Mathew', '3 Palace Road', 'Hill Palace', 'Tripunithura', 'Ernakulam', '01', '682301', '9000000020', 'Indian', '01', 'F', 39, 5, 5, 'RE1'),
   ('P0017', '01', 'Kiran Das', '8 Temple Street', 'Park Road', 'Kaloor', 'Ernakulam', '01', '682017', '9000000017', 'Indian', '02', 'M', 58, 4, 4, 'RE1');
 
 -- Admissions. P0008 has none. P0006, P0007, P0012, P0013 and P0016 are discharged already.
@@ -54,13 +56,14 @@ select 'IP' || substr(pt_no, 2), pt_no, mh, date_trunc('second', now()) - (days 
 from (values ('P0001', 'H1', 5, 'B101', null), ('P0002', 'H1', 6, 'B102', null), ('P0003', 'H1', 4, 'B103', null), ('P0004', 'H1', 7, 'B104', null),
              ('P0005', 'H1', 3, 'B105', null), ('P0006', 'H1', 9, 'B106', 'R'), ('P0007', 'H1', 8, 'B107', 'E'), ('P0009', 'H1', 2, 'B109', null),
              ('P0010', 'H1', 4, 'B110', null), ('P0011', 'H2', 3, 'B111', null), ('P0012', 'H1', 10, 'B112', 'R'), ('P0013', 'H1', 6, 'B113', 'Q'),
-             ('P0014', 'H1', 5, 'B114', null), ('P0015', 'H1', 5, 'B115', null), ('P0016', 'H1', 9, 'B116', 'R'), ('P0017', 'H1', 6, 'B117', null), ('P0018', 'H1', 2, 'B118', null)) a(pt_no, mh, days, bed, status);
+             ('P0014', 'H1', 5, 'B114', null), ('P0015', 'H1', 5, 'B115', null), ('P0016', 'H1', 9, 'B116', 'R'), ('P0017', 'H1', 6, 'B117', null), ('P0018', 'H1', 2, 'B118', null),
+             ('P0019', 'H1', 3, 'B119', null), ('P0020', 'H1', 7, 'B120', 'R')) a(pt_no, mh, days, bed, status);
 update bed set bdc_status = 'O' where bd_code in (select bd_code from ipadmission where ipd_disc is null);
 
 -- Room allocations: open while admitted, released with type D on discharge. P0001 and P0017 moved beds once.
 insert into rmall select 'RM' || substr(ip_no, 3), ip_no, bd_code, ipd_date, case when ipd_disc is null then null else 'D' end, ipd_disc from ipadmission;
 update rmall set rmd_occupdate = rmd_occupdate + interval '1 day' where ip_no in ('IP0001', 'IP0017');
-insert into rmall select 'RM' || substr(ip_no, 3) || 'A', ip_no, case when ip_no = 'IP0001' then 'B120' else 'B119' end, ipd_date, 'T', ipd_date + interval '1 day'
+insert into rmall select 'RM' || substr(ip_no, 3) || 'A', ip_no, case when ip_no = 'IP0001' then 'B121' else 'B122' end, ipd_date, 'T', ipd_date + interval '1 day'
 from ipadmission where ip_no in ('IP0001', 'IP0017');
 
 -- Deaths: P0009 died during the admission; P0007's death entry was started in OP.
@@ -113,11 +116,12 @@ insert into theatrebooking values
   ('TB4002', 'SR3004', 'T2', now() + interval '1 days', now() - interval '2 days', now() + interval '1 days' + interval '1 hour', 'D02', 'N');
 insert into kot values ('KOT501', 'IP0002', now() - interval '1 days', 'P'), ('KOT502', 'IP0002', now() - interval '3 days', 'C');
 
--- P0015's pending requests are there to be cancelled.
+-- P0015's and P0019's pending requests are there to be cancelled.
 insert into drugreq values
   ('DR1009', 'P', 'IP0015', now() - interval '1 days', 'U001', 'O1', 'P', null, null),
   ('DR1010', 'M', 'IP0015', now() - interval '1 days', 'U001', 'O1', 'P', null, null);
-insert into drugreqdet values ('DR1009', 'B5009', 'Aspirin 75 mg', 30), ('DR1010', 'B5010', 'Aspirin 75 mg', 5);
+insert into drugreq values ('DR1011', 'P', 'IP0019', now() - interval '1 days', 'U001', 'O1', 'P', null, null);
+insert into drugreqdet values ('DR1009', 'B5009', 'Aspirin 75 mg', 30), ('DR1010', 'B5010', 'Aspirin 75 mg', 5), ('DR1011', 'B5011', 'Insulin 10 ml', 1);
 insert into procreq values ('PR2005', 'IP0015', now() - interval '1 days', 'U001', 'O1', 'P', null, null);
 insert into procreqdet values ('PR2005', 'B6005', 'Thyroid Profile', 1);
 insert into surgeryreq values
