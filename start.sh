@@ -17,7 +17,7 @@ if [ ${#need[@]} -gt 0 ]; then
 fi
 
 npm install --no-audit --no-fund --silent
-dotnet build src/App.vbproj -c Release -nologo -v q
+dotnet build src/App.vbproj -c Release -nologo -v q -clp:ErrorsOnly
 
 # Site layout: the page answers at /IP/DischargeEntry.aspx, its scripts and styles sit at the root.
 rm -rf "$SITE"
@@ -41,7 +41,7 @@ su postgres -c "psql -q -v ON_ERROR_STOP=1" <<'SQL'
 select 'create role discharge login password ''discharge''' where not exists (select 1 from pg_roles where rolname = 'discharge')\gexec
 select 'create database discharge owner discharge' where not exists (select 1 from pg_database where datname = 'discharge')\gexec
 SQL
-PGPASSWORD=discharge psql -q -h 127.0.0.1 -U discharge -d discharge -v ON_ERROR_STOP=1 -f db/schema.sql -f db/data.sql
+PGPASSWORD=discharge PGOPTIONS="-c client_min_messages=warning" psql -q -h 127.0.0.1 -U discharge -d discharge -v ON_ERROR_STOP=1 -f db/schema.sql -f db/data.sql
 
 # Web server: stop a running one, then fastcgi-mono-server4 on 127.0.0.1:9000 behind nginx on :8080.
 [ -f "$RUN/nginx.pid" ] && kill "$(cat "$RUN/nginx.pid")" 2>/dev/null || true

@@ -1,3 +1,4 @@
+' STAND-IN for the Death Entry screen (not part of this project): see the class comment below.
 Imports System.Web
 
 ''' <summary>

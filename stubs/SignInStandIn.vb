@@ -1,3 +1,4 @@
+' STAND-IN for the hospital's sign-in (not part of this project): see the class comment below.
 Imports System.Web
 Imports System.Web.SessionState
 Imports Cylaza.Mediware.CAS.SqlDataLayer

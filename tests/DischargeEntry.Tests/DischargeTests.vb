@@ -50,7 +50,7 @@ Public Class DischargeTests
         If time = "before room" Then dischargeTime = PageTime(DateTime.Now.AddDays(-30))
         user.PostBack("btnadvsav", "DdlStatus", status, "txtDate", dischargeTime)
         Assert.StartsWith(message, user.Messages().Single())
-        Assert.Equal("", SiteClient.Scalar("select ipd_disc from ipadmission where pt_no = '" & patient & "' and ipd_disc > now() - interval '1 hour'"))
+        Assert.Equal("", SiteClient.Scalar("select ipd_disc from ipadmission where pt_no = @p1 and ipd_disc > now() - interval '1 hour'", patient))
     End Sub
 
     <Fact>
@@ -106,8 +106,8 @@ Public Class DischargeTests
         user.PostBack("btneditPatient", "txtPatientSearch", patient)
         user.PostBack("btDeletePatient", "hdnreason", "wrong entry")
         Assert.Equal(message, user.Messages().Last())
-        Assert.NotEqual("", SiteClient.Scalar("select ipd_disc from ipadmission where pt_no = '" & patient & "'"))
-        Assert.Equal("0", SiteClient.Scalar("select count(*) from applog where pt_no = '" & patient & "'"))
+        Assert.NotEqual("", SiteClient.Scalar("select ipd_disc from ipadmission where pt_no = @p1", patient))
+        Assert.Equal("0", SiteClient.Scalar("select count(*) from applog where pt_no = @p1", patient))
     End Sub
 
     <Fact>

@@ -112,11 +112,14 @@ Public Class SiteClient
         Return If(found.Success, HttpUtility.HtmlDecode(found.Groups(1).Value), Nothing)
     End Function
 
-    ''' <summary>The first column of the first row of a query on the site's database, as text.</summary>
-    Public Shared Function Scalar(ByVal sql As String) As String
+    ''' <summary>The first column of the first row of a query on the site's database, as text; values are @p1, @p2, ...</summary>
+    Public Shared Function Scalar(ByVal sql As String, ParamArray ByVal values() As Object) As String
         Using connection As New NpgsqlConnection("Host=127.0.0.1;Database=discharge;Username=discharge;Password=discharge")
             connection.Open()
             Using command As New NpgsqlCommand(sql, connection)
+                For i As Integer = 0 To values.Length - 1
+                    command.Parameters.AddWithValue("p" & (i + 1), values(i))
+                Next
                 Return Convert.ToString(command.ExecuteScalar())
             End Using
         End Using
