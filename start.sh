@@ -45,10 +45,11 @@ PGPASSWORD=discharge PGOPTIONS="-c client_min_messages=warning" psql -q -h 127.0
 
 # Web server: stop a running one, then fastcgi-mono-server4 on 127.0.0.1:9000 behind nginx on :8080.
 [ -f "$RUN/nginx.pid" ] && kill "$(cat "$RUN/nginx.pid")" 2>/dev/null || true
-pkill -f "fastcgi-mono-server4.exe.*$SITE" 2>/dev/null || true
+[ -f "$RUN/fastcgi.pid" ] && kill "$(cat "$RUN/fastcgi.pid")" 2>/dev/null || true
 sleep 1
 export MONO_IOMAP=all
 nohup fastcgi-mono-server4 /applications=/:"$SITE" /socket=tcp:127.0.0.1:9000 /logfile="$RUN/fastcgi.log" /loglevels=Error >"$RUN/mono.out" 2>&1 &
+echo $! >"$RUN/fastcgi.pid"
 cat >"$RUN/nginx.conf" <<CONF
 worker_processes 1;
 pid $RUN/nginx.pid;

@@ -1,7 +1,6 @@
 ' STAND-IN for the hospital's sign-in (not part of this project): see the class comment below.
 Imports System.Web
 Imports System.Web.SessionState
-Imports Cylaza.Mediware.CAS.SqlDataLayer
 
 ''' <summary>
 ''' STAND-IN for the hospital's sign-in, which is not part of this project. SignIn.ashx?user=CODE looks
