@@ -56,7 +56,7 @@ Partial Class IP_DischargeEntry
                     txtPatientNo.Focus()
                     txtDate.Disabled = True
                     DdlStatus.Enabled = False
-                    _genFun.RunScript(Me, " $('#txtDeathDate').css('disabled', 'disabled');", True)
+                    _genFun.RunScript(Me, " $('#txtDeathDate').attr('disabled', 'disabled');", True)
                     Exit Sub
                 End If
             End If
@@ -67,18 +67,18 @@ Partial Class IP_DischargeEntry
                 Billed = IIf(IsDBNull(dtPharReq.Rows(0)("IPC_DISBILLPROCESS_USCODE")), "", dtPharReq.Rows(0)("IPC_DISBILLPROCESS_USCODE"))
                 BilledName = IIf(IsDBNull(dtPharReq.Rows(0)("USC_NAME")), "", dtPharReq.Rows(0)("USC_NAME"))
                 If BilledName <> "" Then
-                    _genFun.RunScript(Me, "ShowError('Warning',' " & BilledName & " already started the preparation of discharge bill of this patient. Stop the discharge bill preparation and continue..');", False)
+                    _genFun.RunScript(Me, "ShowError('Warning',' " & HttpUtility.JavaScriptStringEncode(BilledName) & " already started the preparation of discharge bill of this patient. Stop the discharge bill preparation and continue..');", False)
                     txtPatientNo.Focus()
                     txtDate.Disabled = True
                     DdlStatus.Enabled = False
-                    _genFun.RunScript(Me, " $('#txtDeathDate').css('disabled', 'disabled');", True)
+                    _genFun.RunScript(Me, " $('#txtDeathDate').attr('disabled', 'disabled');", True)
                     Exit Sub
                 End If
             End If
             DrSlno = ""
-            DischargeStartFromOP = ""
+            DischargeStartFromOP = "0"
             DrSlno = _DischargeEntryBLL.GetDrSlNoForDeletion(Ipno)
-            If DrSlno.Trim <> "0" Or DrSlno.Trim <> "" Then
+            If DrSlno.Trim <> "0" And DrSlno.Trim <> "" Then
                 DischargeStartFromOP = _DischargeEntryBLL.CheckDischargeStartFromOP(DrSlno)
             End If
             If DischargeStartFromOP > 0 Then
@@ -190,7 +190,7 @@ Partial Class IP_DischargeEntry
                 If _dt.Rows.Count > 0 Then
                     hfisdeathentry.Value = _dt.Rows(0)("IPC_DEATHDETLS_DISCENTRY").ToString()
                     If _dt.Rows(0)("IPC_DEATHDETLS_DISCENTRY").ToString() = "Y" Then
-                        Response.Redirect("~/IP/Deathentry.aspx")
+                        Response.Redirect("~/IP/Deathentry.aspx", False)
                     Else
                         lblDeath.Visible = True
                         txtDeathDate.Visible = True
@@ -408,7 +408,7 @@ Partial Class IP_DischargeEntry
                     txtPatientNo.Focus()
                     txtDate.Disabled = True
                     DdlStatus.Enabled = False
-                    _genFun.RunScript(Me, " $('#txtDeathDate').css('disabled', 'disabled');", True)
+                    _genFun.RunScript(Me, " $('#txtDeathDate').attr('disabled', 'disabled');", True)
                     Exit Sub
                 End If
             End If
@@ -419,11 +419,11 @@ Partial Class IP_DischargeEntry
                 Billed = IIf(IsDBNull(dtPharReq.Rows(0)("IPC_DISBILLPROCESS_USCODE")), "", dtPharReq.Rows(0)("IPC_DISBILLPROCESS_USCODE"))
                 BilledName = IIf(IsDBNull(dtPharReq.Rows(0)("USC_NAME")), "", dtPharReq.Rows(0)("USC_NAME"))
                 If BilledName <> "" Then
-                    _genFun.RunScript(Me, "ShowError('Warning',' " & BilledName & " already started the preparation of discharge bill of this patient. Stop the discharge bill preparation and continue..');", False)
+                    _genFun.RunScript(Me, "ShowError('Warning',' " & HttpUtility.JavaScriptStringEncode(BilledName) & " already started the preparation of discharge bill of this patient. Stop the discharge bill preparation and continue..');", False)
                     txtPatientNo.Focus()
                     txtDate.Disabled = True
                     DdlStatus.Enabled = False
-                    _genFun.RunScript(Me, " $('#txtDeathDate').css('disabled', 'disabled');", True)
+                    _genFun.RunScript(Me, " $('#txtDeathDate').attr('disabled', 'disabled');", True)
                     Exit Sub
                 End If
             End If

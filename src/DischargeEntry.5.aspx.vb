@@ -97,10 +97,12 @@ Partial Class IP_DischargeEntry
 
                 colnstatus = ""
 
-                If dtVisitDetails.Rows(0).Item("SRC_PRIORITY").ToString = "L" Then
-                    priority = "Low"
-                ElseIf dtVisitDetails.Rows(0).Item("SRC_PRIORITY").ToString = "H" Then
-                    priority = "High"
+                If dtVisitDetails.Rows.Count > 0 Then
+                    If dtVisitDetails.Rows(0).Item("SRC_PRIORITY").ToString = "L" Then
+                        priority = "Low"
+                    ElseIf dtVisitDetails.Rows(0).Item("SRC_PRIORITY").ToString = "H" Then
+                        priority = "High"
+                    End If
                 End If
 
 
@@ -208,7 +210,7 @@ Partial Class IP_DischargeEntry
 
                 End If
             ElseIf survalue = "Srsch" Then
-                If (dtVisitDetails.Rows.Count = 0 And OutDtVisitDetails.Rows.Count = 0) Then
+                If (dtVisitDetails.Rows.Count = 0 And SetVisitDetails.Rows.Count = 0) Then
                     PatientDetails.Visible = True
                     ptVisit.Visible = False
                     txtPatientNo.Focus()
@@ -222,10 +224,12 @@ Partial Class IP_DischargeEntry
 
                 colnstatus = ""
 
-                If dtVisitDetails.Rows(0).Item("SRC_PRIORITY").ToString = "L" Then
-                    priority = "Low"
-                ElseIf dtVisitDetails.Rows(0).Item("SRC_PRIORITY").ToString = "H" Then
-                    priority = "High"
+                If dtVisitDetails.Rows.Count > 0 Then
+                    If dtVisitDetails.Rows(0).Item("SRC_PRIORITY").ToString = "L" Then
+                        priority = "Low"
+                    ElseIf dtVisitDetails.Rows(0).Item("SRC_PRIORITY").ToString = "H" Then
+                        priority = "High"
+                    End If
                 End If
 
 
@@ -266,7 +270,7 @@ Partial Class IP_DischargeEntry
                     Sttmultibilldiv.AppendLine("      <tr style='background-color :white ;height:20px;border-bottom-color: black;border-bottom-width: .5em;' >")
                     Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Theater :</td><td style='text-align: left;width: 29%'>" & SetVisitDetails.Rows(0).Item("THC_DESC").ToString & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
                                                "<td style='width:0px;text-align: left;'>Surgery Date. :</td><td style='text-align: left;'>" & SetVisitDetails.Rows(0).Item("TBD_DATE").ToString & "</td></tr>")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Req. Doctor :</td><td  style='text-align: left;'>" & SetVisitDetails.Rows(0).Item("SRC_DESC").ToString & "</td></tr>")
+                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Surgery :</td><td  style='text-align: left;'>" & SetVisitDetails.Rows(0).Item("SRC_DESC").ToString & "</td></tr>")
                     Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Date:</td><td style='text-align: left;'>" & SetVisitDetails.Rows(0).Item("BKD_DATE").ToString & "</td> <td></td><td style='text-align: left'>To:</td><td style='text-align: left;'>" & SetVisitDetails.Rows(0).Item("TBD_ENDDATE").ToString & "</td></tr>")
                     Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Doctor :</td><td  style='text-align: left;'>" & SetVisitDetails.Rows(0).Item("DOC_NAME").ToString & "</td></tr>")
 
@@ -279,7 +283,7 @@ Partial Class IP_DischargeEntry
 
             ElseIf survalue = "SrCan" Then
                 ' If Surgery is canceled then retrieve below data
-                If (dtVisitDetails.Rows.Count = 0 And OutDtVisitDetails.Rows.Count = 0) Then
+                If (dtVisitDetails.Rows.Count = 0) Then
                     PatientDetails.Visible = True
                     ptVisit.Visible = False
                     txtPatientNo.Focus()

@@ -101,10 +101,10 @@ Partial Class IP_DischargeEntry
                 _genFun.RunScript(Me, " $('#lblDeath').css('visibility', 'hidden');", True)
                 _genFun.RunScript(Me, " $('#txtDeathDate').css('visibility', 'hidden');", True)
             End If
-            ' Runs after the query-string branches on every request, so the DdlStatus lock set for
-            ' death entries does not outlast the first load.
+            ' Runs after the query-string branches on every request. DdlStatus is unlocked on
+            ' postbacks only, so the lock set on the first load (death entry) stands.
             txtDate.Disabled = False
-            DdlStatus.Enabled = True
+            If IsPostBack Then DdlStatus.Enabled = True
             txtPatientNo.Focus()
             EditDelRights()
         Catch ex As Exception
@@ -259,9 +259,9 @@ Partial Class IP_DischargeEntry
                 tvwDischarge.Focus()
                 Exit Sub
             ElseIf Not tvwDischarge.SelectedNode Is Nothing Then
-                ' A selected node whose parent is at depth 0 is a category node, not a request, so
-                ' nothing is cancelled.
-                If tvwDischarge.SelectedNode.Parent.Depth = 0 Then
+                ' A top-level node, or one whose parent is at depth 0, is a category node, not a
+                ' request, so nothing is cancelled.
+                If tvwDischarge.SelectedNode.Parent Is Nothing OrElse tvwDischarge.SelectedNode.Parent.Depth = 0 Then
                     _genFun.RunScript(Me, "ShowError('Warning','Please select the text for cancel');", False)
                     tvwDischarge.Focus()
                     Exit Sub
@@ -337,13 +337,14 @@ Partial Class IP_DischargeEntry
 
             IpNo = HdIpno.Value
             deathslno = _DischargeEntryBLL.GetDrSlNoForDeletion(IpNo)
-            ' "0" means no death record. A non-zero backlog count only shows a warning and does
-            ' not stop the edit.
+            ' "0" means no death record. A non-zero backlog count shows a warning and stops the
+            ' edit.
             If (deathslno.Trim() <> "0") Then
                 Dim Transblcklogslno As String = _DischargeEntryBLL.GetTransblcklogCountDetails(IpNo)
                 If (Transblcklogslno.Trim() <> "0") Then
                     _genFun.RunScript(Me, "ShowError('Warning','Death Entry Already Started in OP For This Patient, Editing Not Possible');", False)
                     txtPatientNo.Focus()
+                    Exit Sub
                 End If
 
             End If
@@ -354,7 +355,7 @@ Partial Class IP_DischargeEntry
             If (strdmcslno.Trim() <> "0") Then
                 txtDate.Disabled = True
                 DdlStatus.Enabled = False
-                _genFun.RunScript(Me, " $('#txtDeathDate').css('disabled', 'disabled');", True)
+                _genFun.RunScript(Me, " $('#txtDeathDate').attr('disabled', 'disabled');", True)
                 _genFun.RunScript(Me, "ShowDiagnosis();", True)
 
             Else

@@ -54,6 +54,21 @@ Public Class DischargeTests
     End Sub
 
     <Fact>
+    Public Sub SaveAndDelete_BillInPreparation_QuoteInTheUserNameStaysInTheMessage()
+        SiteClient.Scalar("update users set usc_name = 'Divya D''Souza' where us_code = 'U004'")
+        Try
+            Dim user As New SiteClient("U001")
+            user.PostBack("btPatientSearch", "txtPatientNo", "P0005")
+            user.PostBack("btnadvsav", "DdlStatus", "R")
+            Assert.Contains("ShowError('Warning',' Divya D\u0027Souza already started the preparation", user.Page)
+            user.PostBack("btDeletePatient", "hdnreason", "wrong entry")
+            Assert.Contains("ShowError('Warning',' Divya D\u0027Souza already started the preparation", user.Page)
+        Finally
+            SiteClient.Scalar("update users set usc_name = 'Divya Menon' where us_code = 'U004'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Edit_FindsTheSavedDischargeAndSavesItAgain()
         Dim user As New SiteClient("U001")
         user.PostBack("btneditPatient", "txtPatientSearch", "P0006")
@@ -71,13 +86,15 @@ Public Class DischargeTests
     <Fact>
     Public Sub Edit_RefusesOrWarns()
         Dim user As New SiteClient("U001")
-        user.PostBack("btneditPatient", "txtPatientSearch", "P0003")
-        Assert.Equal({"Warning: Discharge not found"}, user.Messages())
         user.PostBack("btneditPatient", "txtPatientSearch", "P0007")
         Assert.Contains("Warning: Death Entry Already Started in OP For This Patient, Editing Not Possible", user.Messages())
+        Assert.True(user.IsDisabled("btDelete"))
+        user.PostBack("btneditPatient", "txtPatientSearch", "P0003")
+        Assert.Equal({"Warning: Discharge not found"}, user.Messages())
         user.PostBack("btneditPatient", "txtPatientSearch", "P0012")
         Assert.True(user.IsDisabled("txtDate"))
         Assert.True(user.IsDisabled("DdlStatus"))
+        Assert.Contains("$('#txtDeathDate').attr('disabled', 'disabled');", user.Page)
         Assert.Contains("ShowDiagnosis();", user.Page)
         Dim noRights As New SiteClient("U002")
         noRights.PostBack("btneditPatient", "txtPatientSearch", "P0006")

@@ -31,6 +31,7 @@ Public Class OpenAndLoadTests
         Dim user As New SiteClient("U001", "from=DeathEntry&Ipno=IP0003&ptno=P0003")
         Assert.Equal("Peter Paul", user.Value("txtPatientName"))
         Assert.Equal("E", user.SelectedStatus())
+        Assert.True(user.IsDisabled("DdlStatus"))
         Assert.Contains("$('#txtDeathDate').css('visibility', 'visible');", user.Page)
     End Sub
 
