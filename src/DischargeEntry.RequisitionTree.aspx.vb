@@ -25,12 +25,12 @@ Partial Class IP_DischargeEntry
     ''' </summary>
     Private Function LoadPatientDetails() As DeathEntryDto
         Dim tDeathEntryDto As DeathEntryDto
-        Dim _txtSurgeryTime As String
+        Dim _admissionDate As String
         Dim _IpMasterBll As IPAdmissionBLL
         Try
             _IpMasterBll = New IPAdmissionBLL
             tDeathEntryDto = New DeathEntryDto()
-            _txtSurgeryTime = ""
+            _admissionDate = ""
             ' The RM lookup uses the IpNo field, while the admission lookup below uses
             ' HdIpno.Value. HdSlno keeps its old value when no row is found.
             _dt = _DischargeEntryBLL.GetRmallDetails(IpNo)
@@ -42,12 +42,12 @@ Partial Class IP_DischargeEntry
             _dt = _DischargeEntryBLL.GetAdmissionDetails(HdIpno.Value)
             If _dt.Rows.Count > 0 Then
                 tDeathEntryDto.PT_NO = IIf(IsDBNull(_dt.Rows(0)("PT_NO")), "", _dt.Rows(0)("PT_NO"))
-                _txtSurgeryTime = IIf(IsDBNull(_dt.Rows(0)("IPD_DATE")), "", _dt.Rows(0)("IPD_DATE"))
-                If Not _txtSurgeryTime = "" Then
+                _admissionDate = IIf(IsDBNull(_dt.Rows(0)("IPD_DATE")), "", _dt.Rows(0)("IPD_DATE"))
+                If Not _admissionDate = "" Then
                     ' DRD_DATE must be copied from patientdate before the same field is reused for
                     ' the death date below. When IPD_DATE is null this step is skipped and
                     ' DRD_DATE is not set here.
-                    _genFun.ConvertToDate(_txtSurgeryTime, patientdate, "dd/MM/yyyy hh:mm:ss tt")
+                    _genFun.ConvertToDate(_admissionDate, patientdate, "dd/MM/yyyy hh:mm:ss tt")
                     tDeathEntryDto.DRD_DATE = patientdate
                 End If
                 tDeathEntryDto.SA_CODE = IIf(IsDBNull(_dt.Rows(0)("SA_CODE")), "", _dt.Rows(0)("SA_CODE"))
@@ -94,18 +94,18 @@ Partial Class IP_DischargeEntry
     ''' Fills the pharmacy, refund, procedure and surgery branches of tvwDischarge, plus food when
     ''' requested, for the patient in HdIpno. It runs one query per status node.
     ''' </summary>
-    Private Sub BindCompletedPharmacyRequisitionTreeview()
+    Private Sub BindRequisitionTreeview()
         Try
             ClearTreeNodes()
-            Dim _parentTreenode, _childrenchildTreenode, _scheduledchildTreenode As New TreeNode()
+            Dim _parentTreenode, _statusTreenode, _surgeryStatusTreenode As New TreeNode()
             ' The walk matches nodes by Value and Text, but adds children by fixed position. The
             ' markup must keep Ph, Mr, Pr, Sr and Fr as root nodes 0 to 4, with Completed, Pending
             ' and Cancelled as children 0 to 2 of each, and Pending as child 0 of Fr. Reordering
             ' one node sends rows to the wrong branch.
             For Each _parentTreenode In Me.tvwDischarge.Nodes
-                For Each _childrenchildTreenode In _parentTreenode.ChildNodes
+                For Each _statusTreenode In _parentTreenode.ChildNodes
                     If _parentTreenode.Value = "Ph" Then
-                        If _childrenchildTreenode.Text = "Completed" Then
+                        If _statusTreenode.Text = "Completed" Then
                             _dt = _DischargeEntryBLL.GetCompletedPharmacyRequisitionDetails(HdIpno.Value)
                             If _dt.Rows.Count > 0 Then
                                 ' hfdrslno is shared by all six pharmacy and refund lists, and
@@ -114,80 +114,80 @@ Partial Class IP_DischargeEntry
                                 ' empty list leaves the previous value.
                                 hfdrslno.Value = _dt.Rows(0).Item("DR_SLNO").ToString()
                                 For Each _dr As DataRow In _dt.Rows
-                                    Dim _surgeryRegistryNode As New TreeNode
+                                    Dim _requisitionNode As New TreeNode
                                     ' Every list except food uses the bmc_slno column for both
                                     ' text and value, so selection code reads the same number from
                                     ' either.
-                                    _surgeryRegistryNode.Text = _dr.Item("bmc_slno").ToString
-                                    _surgeryRegistryNode.Value = _dr.Item("bmc_slno").ToString
+                                    _requisitionNode.Text = _dr.Item("bmc_slno").ToString
+                                    _requisitionNode.Value = _dr.Item("bmc_slno").ToString
                                     ' The new node goes under a grandchild of the node being
                                     ' visited, not into a collection the loops walk, so the For
                                     ' Each loops are not disturbed.
-                                    Me.tvwDischarge.Nodes(0).ChildNodes(0).ChildNodes.Add(_surgeryRegistryNode)
+                                    Me.tvwDischarge.Nodes(0).ChildNodes(0).ChildNodes.Add(_requisitionNode)
                                 Next
                             End If
-                        ElseIf _childrenchildTreenode.Text = "Pending" Then
+                        ElseIf _statusTreenode.Text = "Pending" Then
                             _dt = _DischargeEntryBLL.GetPendingPharmacyRequisitionDetails(HdIpno.Value)
                             If _dt.Rows.Count > 0 Then
                                 hfdrslno.Value = _dt.Rows(0).Item("DR_SLNO").ToString()
                                 For Each _dr As DataRow In _dt.Rows
-                                    Dim _surgeryRegistryNode As New TreeNode
-                                    _surgeryRegistryNode.Text = _dr.Item("bmc_slno").ToString
-                                    _surgeryRegistryNode.Value = _dr.Item("bmc_slno").ToString
-                                    Me.tvwDischarge.Nodes(0).ChildNodes(1).ChildNodes.Add(_surgeryRegistryNode)
+                                    Dim _requisitionNode As New TreeNode
+                                    _requisitionNode.Text = _dr.Item("bmc_slno").ToString
+                                    _requisitionNode.Value = _dr.Item("bmc_slno").ToString
+                                    Me.tvwDischarge.Nodes(0).ChildNodes(1).ChildNodes.Add(_requisitionNode)
                                 Next
                             End If
-                        ElseIf _childrenchildTreenode.Text = "Cancelled" Then
+                        ElseIf _statusTreenode.Text = "Cancelled" Then
                             _dt = _DischargeEntryBLL.GetCancelledPharmacyRequisitionDetails(HdIpno.Value)
                             If _dt.Rows.Count > 0 Then
                                 hfdrslno.Value = _dt.Rows(0).Item("DR_SLNO").ToString()
                                 For Each _dr As DataRow In _dt.Rows
-                                    Dim _surgeryRegistryNode As New TreeNode
-                                    _surgeryRegistryNode.Text = _dr.Item("bmc_slno").ToString
-                                    _surgeryRegistryNode.Value = _dr.Item("bmc_slno").ToString
-                                    Me.tvwDischarge.Nodes(0).ChildNodes(2).ChildNodes.Add(_surgeryRegistryNode)
+                                    Dim _requisitionNode As New TreeNode
+                                    _requisitionNode.Text = _dr.Item("bmc_slno").ToString
+                                    _requisitionNode.Value = _dr.Item("bmc_slno").ToString
+                                    Me.tvwDischarge.Nodes(0).ChildNodes(2).ChildNodes.Add(_requisitionNode)
                                 Next
                             End If
                         End If
                     End If
                     If _parentTreenode.Value = "Mr" Then
-                        If _childrenchildTreenode.Text = "Completed" Then
+                        If _statusTreenode.Text = "Completed" Then
                             _dt = _DischargeEntryBLL.GetCompletedPharmacyRefundRequisitionDetails(HdIpno.Value)
                             If _dt.Rows.Count > 0 Then
                                 hfdrslno.Value = _dt.Rows(0).Item("DR_SLNO").ToString()
                                 For Each _dr As DataRow In _dt.Rows
-                                    Dim _surgeryRegistryNode As New TreeNode
-                                    _surgeryRegistryNode.Text = _dr.Item("bmc_slno").ToString
-                                    _surgeryRegistryNode.Value = _dr.Item("bmc_slno").ToString
-                                    Me.tvwDischarge.Nodes(1).ChildNodes(0).ChildNodes.Add(_surgeryRegistryNode)
+                                    Dim _requisitionNode As New TreeNode
+                                    _requisitionNode.Text = _dr.Item("bmc_slno").ToString
+                                    _requisitionNode.Value = _dr.Item("bmc_slno").ToString
+                                    Me.tvwDischarge.Nodes(1).ChildNodes(0).ChildNodes.Add(_requisitionNode)
                                 Next
                             End If
-                        ElseIf _childrenchildTreenode.Text = "Pending" Then
+                        ElseIf _statusTreenode.Text = "Pending" Then
                             _dt = _DischargeEntryBLL.GetPendingPharmacyRefundRequisitionDetails(HdIpno.Value)
                             If _dt.Rows.Count > 0 Then
                                 hfdrslno.Value = _dt.Rows(0).Item("DR_SLNO").ToString()
                                 For Each _dr As DataRow In _dt.Rows
-                                    Dim _surgeryRegistryNode As New TreeNode
-                                    _surgeryRegistryNode.Text = _dr.Item("bmc_slno").ToString
-                                    _surgeryRegistryNode.Value = _dr.Item("bmc_slno").ToString
-                                    Me.tvwDischarge.Nodes(1).ChildNodes(1).ChildNodes.Add(_surgeryRegistryNode)
+                                    Dim _requisitionNode As New TreeNode
+                                    _requisitionNode.Text = _dr.Item("bmc_slno").ToString
+                                    _requisitionNode.Value = _dr.Item("bmc_slno").ToString
+                                    Me.tvwDischarge.Nodes(1).ChildNodes(1).ChildNodes.Add(_requisitionNode)
                                 Next
                             End If
-                        ElseIf _childrenchildTreenode.Text = "Cancelled" Then
+                        ElseIf _statusTreenode.Text = "Cancelled" Then
                             _dt = _DischargeEntryBLL.GetCancelledPharmacyRefundRequisitionDetails(HdIpno.Value)
                             If _dt.Rows.Count > 0 Then
                                 hfdrslno.Value = _dt.Rows(0).Item("DR_SLNO").ToString()
                                 For Each _dr As DataRow In _dt.Rows
-                                    Dim _surgeryRegistryNode As New TreeNode
-                                    _surgeryRegistryNode.Text = _dr.Item("bmc_slno").ToString
-                                    _surgeryRegistryNode.Value = _dr.Item("bmc_slno").ToString
-                                    Me.tvwDischarge.Nodes(1).ChildNodes(2).ChildNodes.Add(_surgeryRegistryNode)
+                                    Dim _requisitionNode As New TreeNode
+                                    _requisitionNode.Text = _dr.Item("bmc_slno").ToString
+                                    _requisitionNode.Value = _dr.Item("bmc_slno").ToString
+                                    Me.tvwDischarge.Nodes(1).ChildNodes(2).ChildNodes.Add(_requisitionNode)
                                 Next
                             End If
                         End If
                     End If
                     If _parentTreenode.Value = "Pr" Then
-                        If _childrenchildTreenode.Text = "Completed" Then
+                        If _statusTreenode.Text = "Completed" Then
                             _dt = _DischargeEntryBLL.GetCompletedProcedureRequisitionDetails(HdIpno.Value)
                             If _dt.Rows.Count > 0 Then
                                 ' hfbmcslno is shared by the procedure and surgery lists.
@@ -196,76 +196,76 @@ Partial Class IP_DischargeEntry
                                 ' replaces the procedure value.
                                 hfbmcslno.Value = _dt.Rows(0).Item("bmc_slno1").ToString()
                                 For Each _dr As DataRow In _dt.Rows
-                                    Dim _surgeryRegistryNode As New TreeNode
-                                    _surgeryRegistryNode.Text = _dr.Item("bmc_slno").ToString
-                                    _surgeryRegistryNode.Value = _dr.Item("bmc_slno").ToString
-                                    Me.tvwDischarge.Nodes(2).ChildNodes(0).ChildNodes.Add(_surgeryRegistryNode)
+                                    Dim _requisitionNode As New TreeNode
+                                    _requisitionNode.Text = _dr.Item("bmc_slno").ToString
+                                    _requisitionNode.Value = _dr.Item("bmc_slno").ToString
+                                    Me.tvwDischarge.Nodes(2).ChildNodes(0).ChildNodes.Add(_requisitionNode)
                                 Next
                             End If
-                        ElseIf _childrenchildTreenode.Text = "Pending" Then
+                        ElseIf _statusTreenode.Text = "Pending" Then
                             _dt = _DischargeEntryBLL.GetPendingProcedureRequisitionDetails(HdIpno.Value)
                             If _dt.Rows.Count > 0 Then
                                 hfbmcslno.Value = _dt.Rows(0).Item("bmc_slno1").ToString()
                                 For Each _dr As DataRow In _dt.Rows
-                                    Dim _surgeryRegistryNode As New TreeNode
-                                    _surgeryRegistryNode.Text = _dr.Item("bmc_slno").ToString
-                                    _surgeryRegistryNode.Value = _dr.Item("bmc_slno").ToString
-                                    Me.tvwDischarge.Nodes(2).ChildNodes(1).ChildNodes.Add(_surgeryRegistryNode)
+                                    Dim _requisitionNode As New TreeNode
+                                    _requisitionNode.Text = _dr.Item("bmc_slno").ToString
+                                    _requisitionNode.Value = _dr.Item("bmc_slno").ToString
+                                    Me.tvwDischarge.Nodes(2).ChildNodes(1).ChildNodes.Add(_requisitionNode)
                                 Next
                             End If
-                        ElseIf _childrenchildTreenode.Text = "Cancelled" Then
+                        ElseIf _statusTreenode.Text = "Cancelled" Then
                             _dt = _DischargeEntryBLL.GetCancelledProcedureRequisitionDetails(HdIpno.Value)
                             If _dt.Rows.Count > 0 Then
                                 hfbmcslno.Value = _dt.Rows(0).Item("bmc_slno1").ToString()
                                 For Each _dr As DataRow In _dt.Rows
-                                    Dim _surgeryRegistryNode As New TreeNode
-                                    _surgeryRegistryNode.Text = _dr.Item("bmc_slno").ToString
-                                    _surgeryRegistryNode.Value = _dr.Item("bmc_slno").ToString
-                                    Me.tvwDischarge.Nodes(2).ChildNodes(2).ChildNodes.Add(_surgeryRegistryNode)
+                                    Dim _requisitionNode As New TreeNode
+                                    _requisitionNode.Text = _dr.Item("bmc_slno").ToString
+                                    _requisitionNode.Value = _dr.Item("bmc_slno").ToString
+                                    Me.tvwDischarge.Nodes(2).ChildNodes(2).ChildNodes.Add(_requisitionNode)
                                 Next
                             End If
                         End If
                     End If
                     If _parentTreenode.Value = "Sr" Then
-                        If _childrenchildTreenode.Text = "Completed" Then
+                        If _statusTreenode.Text = "Completed" Then
                             _dt = _DischargeEntryBLL.GetCompletedSurgeryRequisitionDetails(HdIpno.Value)
                             If _dt.Rows.Count > 0 Then
                                 hfbmcslno.Value = _dt.Rows(0).Item("SR_SLNO").ToString()
                                 For Each _dr As DataRow In _dt.Rows
-                                    Dim _surgeryRegistryNode As New TreeNode
-                                    _surgeryRegistryNode.Text = _dr.Item("bmc_slno").ToString
-                                    _surgeryRegistryNode.Value = _dr.Item("bmc_slno").ToString
-                                    Me.tvwDischarge.Nodes(3).ChildNodes(0).ChildNodes.Add(_surgeryRegistryNode)
+                                    Dim _requisitionNode As New TreeNode
+                                    _requisitionNode.Text = _dr.Item("bmc_slno").ToString
+                                    _requisitionNode.Value = _dr.Item("bmc_slno").ToString
+                                    Me.tvwDischarge.Nodes(3).ChildNodes(0).ChildNodes.Add(_requisitionNode)
                                 Next
                             End If
-                        ElseIf (_childrenchildTreenode.Text = "Pending") Then
+                        ElseIf (_statusTreenode.Text = "Pending") Then
                             ' Only surgery Pending has a third level. Requested, Acknowledged and
                             ' Scheduled must stay its children 0 to 2, matching the fixed indexes
                             ' below.
-                            For Each _scheduledchildTreenode In _childrenchildTreenode.ChildNodes
-                                If (_scheduledchildTreenode.Text = "Requested") Then
+                            For Each _surgeryStatusTreenode In _statusTreenode.ChildNodes
+                                If (_surgeryStatusTreenode.Text = "Requested") Then
                                     _dt = _DischargeEntryBLL.GetPendingRequestedSurgeryRequisitionDetails(HdIpno.Value)
                                     If _dt.Rows.Count > 0 Then
                                         hfbmcslno.Value = _dt.Rows(0).Item("SR_SLNO").ToString()
                                         For Each _dr As DataRow In _dt.Rows
-                                            Dim _surgeryRegistryNode As New TreeNode
-                                            _surgeryRegistryNode.Text = _dr.Item("bmc_slno").ToString
-                                            _surgeryRegistryNode.Value = _dr.Item("bmc_slno").ToString
-                                            Me.tvwDischarge.Nodes(3).ChildNodes(1).ChildNodes(0).ChildNodes.Add(_surgeryRegistryNode)
+                                            Dim _requisitionNode As New TreeNode
+                                            _requisitionNode.Text = _dr.Item("bmc_slno").ToString
+                                            _requisitionNode.Value = _dr.Item("bmc_slno").ToString
+                                            Me.tvwDischarge.Nodes(3).ChildNodes(1).ChildNodes(0).ChildNodes.Add(_requisitionNode)
                                         Next
                                     End If
-                                ElseIf (_scheduledchildTreenode.Text = "Acknowledged") Then
+                                ElseIf (_surgeryStatusTreenode.Text = "Acknowledged") Then
                                     _dt = _DischargeEntryBLL.GetPendingAcknoledgedSurgeryRequisitionDetails(HdIpno.Value)
                                     If _dt.Rows.Count > 0 Then
                                         hfbmcslno.Value = _dt.Rows(0).Item("SR_SLNO").ToString()
                                         For Each _dr As DataRow In _dt.Rows
-                                            Dim _surgeryRegistryNode As New TreeNode
-                                            _surgeryRegistryNode.Text = _dr.Item("bmc_slno").ToString
-                                            _surgeryRegistryNode.Value = _dr.Item("bmc_slno").ToString
-                                            Me.tvwDischarge.Nodes(3).ChildNodes(1).ChildNodes(1).ChildNodes.Add(_surgeryRegistryNode)
+                                            Dim _requisitionNode As New TreeNode
+                                            _requisitionNode.Text = _dr.Item("bmc_slno").ToString
+                                            _requisitionNode.Value = _dr.Item("bmc_slno").ToString
+                                            Me.tvwDischarge.Nodes(3).ChildNodes(1).ChildNodes(1).ChildNodes.Add(_requisitionNode)
                                         Next
                                     End If
-                                ElseIf (_scheduledchildTreenode.Text = "Scheduled") Then
+                                ElseIf (_surgeryStatusTreenode.Text = "Scheduled") Then
                                     _dt = _DischargeEntryBLL.GetPendingScheduledSurgeryRequisitionDetails(HdIpno.Value)
                                     'Leave out cancelled surgeries
                                     If _dt.Select("TB_CANCEL='N'", "SR_SLNO").Length > 0 Then
@@ -276,24 +276,24 @@ Partial Class IP_DischargeEntry
                                     If _dt.Rows.Count > 0 Then
                                         hfbmcslno.Value = _dt.Rows(0).Item("SR_SLNO").ToString()
                                         For Each _dr As DataRow In _dt.Rows
-                                            Dim _surgeryRegistryNode As New TreeNode
-                                            _surgeryRegistryNode.Text = _dr.Item("bmc_slno").ToString
-                                            _surgeryRegistryNode.Value = _dr.Item("bmc_slno").ToString
-                                            Me.tvwDischarge.Nodes(3).ChildNodes(1).ChildNodes(2).ChildNodes.Add(_surgeryRegistryNode)
+                                            Dim _requisitionNode As New TreeNode
+                                            _requisitionNode.Text = _dr.Item("bmc_slno").ToString
+                                            _requisitionNode.Value = _dr.Item("bmc_slno").ToString
+                                            Me.tvwDischarge.Nodes(3).ChildNodes(1).ChildNodes(2).ChildNodes.Add(_requisitionNode)
                                         Next
                                     End If
                                 End If
                             Next
-                        ElseIf (_childrenchildTreenode.Text = "Cancelled") Then
+                        ElseIf (_statusTreenode.Text = "Cancelled") Then
                             ' This list never sets hfbmcslno, so the value from an earlier surgery
                             ' or procedure list stays.
                             _dt = _DischargeEntryBLL.GetCancelledSurgeryRequisitionDetails(HdIpno.Value)
                             If _dt.Rows.Count > 0 Then
                                 For Each _dr As DataRow In _dt.Rows
-                                    Dim _surgeryRegistryNode As New TreeNode
-                                    _surgeryRegistryNode.Text = _dr.Item("bmc_slno").ToString
-                                    _surgeryRegistryNode.Value = _dr.Item("bmc_slno").ToString
-                                    Me.tvwDischarge.Nodes(3).ChildNodes(2).ChildNodes.Add(_surgeryRegistryNode)
+                                    Dim _requisitionNode As New TreeNode
+                                    _requisitionNode.Text = _dr.Item("bmc_slno").ToString
+                                    _requisitionNode.Value = _dr.Item("bmc_slno").ToString
+                                    Me.tvwDischarge.Nodes(3).ChildNodes(2).ChildNodes.Add(_requisitionNode)
                                 Next
                             End If
                         End If
@@ -303,16 +303,16 @@ Partial Class IP_DischargeEntry
                     If Request("FBRequest") = "Y" Then
 
                         If _parentTreenode.Value = "Fr" Then
-                            If _childrenchildTreenode.Text = "Pending" Then
+                            If _statusTreenode.Text = "Pending" Then
                                 _dt = _DischargeEntryBLL.GetPendingFandBRequisitionDetails(HdIpno.Value)
                                 If _dt.Rows.Count > 0 Then
                                     For Each _dr As DataRow In _dt.Rows
-                                        Dim _surgeryRegistryNode As New TreeNode
+                                        Dim _requisitionNode As New TreeNode
                                         ' The label joins KOTNO and KOTDATE with " - ", but the
                                         ' node value keeps KOTNO alone.
-                                        _surgeryRegistryNode.Text = _dr.Item("KOTNO").ToString & " - " & _dr.Item("KOTDATE").ToString
-                                        _surgeryRegistryNode.Value = _dr.Item("KOTNO").ToString
-                                        Me.tvwDischarge.Nodes(4).ChildNodes(0).ChildNodes.Add(_surgeryRegistryNode)
+                                        _requisitionNode.Text = _dr.Item("KOTNO").ToString & " - " & _dr.Item("KOTDATE").ToString
+                                        _requisitionNode.Value = _dr.Item("KOTNO").ToString
+                                        Me.tvwDischarge.Nodes(4).ChildNodes(0).ChildNodes.Add(_requisitionNode)
                                     Next
                                 End If
                             End If

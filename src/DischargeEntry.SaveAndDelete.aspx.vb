@@ -32,7 +32,7 @@ Partial Class IP_DischargeEntry
             Dim BilledName As String = ""
             Dim DrSlno As String
             Dim DischargeStartFromOP As String
-            Dim _regstrationbll As RegistrationBLL
+            Dim _registrationBLL As RegistrationBLL
             Dim objGenFun As New GenFunction
             Dim Status As Boolean
             hfeditpatient.Value = "delete"
@@ -143,8 +143,8 @@ Partial Class IP_DischargeEntry
             End If
 
             id_status = ""
-            _regstrationbll = New RegistrationBLL()
-            id_status = _regstrationbll.CheckDeathOfPatient(txtPatientNo.Value, 0)
+            _registrationBLL = New RegistrationBLL()
+            id_status = _registrationBLL.CheckDeathOfPatient(txtPatientNo.Value, 0)
             If Not id_status = "0" Then
                 _genFun.RunScript(Me, "ShowError('Warning','Patient expired. Cannot delete');", False)
                 DdlStatus.Enabled = False
@@ -174,7 +174,7 @@ Partial Class IP_DischargeEntry
                         ClearFields()
                         btDelete.Enabled = False
                         txtPatientNo.Value = ""
-                        BindCompletedPharmacyRequisitionTreeview()
+                        BindRequisitionTreeview()
                     End If
                 End If
             End If
@@ -206,15 +206,15 @@ Partial Class IP_DischargeEntry
         Try
             Dim DeathEntryDet As DeathEntryDto
             Dim BilledName As String
-            Dim _regstrationbll As RegistrationBLL
+            Dim _registrationBLL As RegistrationBLL
             Dim Status As String = ""
             Dim objGenFun As New GenFunction
-            Const formate As String = "dd/MM/yyyy hh:mm:ss tt"
-            Dim Dtd As Date
+            Const dateFormat As String = "dd/MM/yyyy hh:mm:ss tt"
+            Dim deathDate As Date
             Dim PatientDeath As DateTime
             Dim AdmnD As Date
             Dim pdischargedate As Date
-            Dim dec As Date
+            Dim occupyDate As Date
             Dim iRow As Integer
             Dim iFor As Integer
             Dim iCol As Integer
@@ -274,8 +274,8 @@ Partial Class IP_DischargeEntry
                     txtDate.Focus()
                     Exit Sub
                 End If
-                _genFun.ConvertToDate(txtAdmissionDate.Value, AdmnD, formate)
-                _genFun.ConvertToDate(txtDate.Value, pdischargedate, formate)
+                _genFun.ConvertToDate(txtAdmissionDate.Value, AdmnD, dateFormat)
+                _genFun.ConvertToDate(txtDate.Value, pdischargedate, dateFormat)
                 If hfgracedays.Value = "" Then
                     hfgracedays.Value = "0"
                 End If
@@ -288,26 +288,26 @@ Partial Class IP_DischargeEntry
                         Rlstype = dtPharReq.Rows(iRow)("rmc_relesetype").ToString
 
                         Dim rmdt As Date
-                        Dim dateDad As Date
+                        Dim admissionDate As Date
                         If Rlstype = "" Then
                             If dtPharReq.Rows(iRow)("rmd_occupdate").ToString() <> "" Then
-                                _genFun.ConvertToDate(dtPharReq.Rows(iRow)("rmd_occupdate").ToString(), rmdt, formate)
+                                _genFun.ConvertToDate(dtPharReq.Rows(iRow)("rmd_occupdate").ToString(), rmdt, dateFormat)
                             End If
-                            _genFun.ConvertToDate(txtDate.Value, patientdate, formate)
-                            _genFun.ConvertToDate(txtDeathDate.Value, Dtd, formate)
+                            _genFun.ConvertToDate(txtDate.Value, patientdate, dateFormat)
+                            _genFun.ConvertToDate(txtDeathDate.Value, deathDate, dateFormat)
                             If rmdt > patientdate Then
-                                _genFun.RunScript(Me, "ShowError('Warning','Discharge date should be greater than room occupy date [" & _genFun.GetDateString(rmdt, "dd/MM/yyyy hh:mm:ss tt") & "]');", False)
+                                _genFun.RunScript(Me, "ShowError('Warning','Discharge date should be greater than room occupy date [" & _genFun.GetDateString(rmdt, dateFormat) & "]');", False)
                                 txtPatientNo.Focus()
                                 Exit Sub
                             End If
-                            If Dtd > patientdate Then
+                            If deathDate > patientdate Then
                                 _genFun.RunScript(Me, "ShowError('Warning','Death time should not be greater than discharge time');", False)
                                 Exit Sub
                             End If
                             If txtAdmissionDate.Value <> "" Then
-                                _genFun.ConvertToDate(txtAdmissionDate.Value, dateDad, formate)
+                                _genFun.ConvertToDate(txtAdmissionDate.Value, admissionDate, dateFormat)
                             End If
-                            If dateDad > Dtd And DdlStatus.SelectedValue = "E" Then
+                            If admissionDate > deathDate And DdlStatus.SelectedValue = "E" Then
                                 _genFun.RunScript(Me, "ShowError('Warning','Death time should be greater than admission time');", False)
                                 txtDeathDate.Focus()
                                 Exit Sub
@@ -375,11 +375,11 @@ Partial Class IP_DischargeEntry
                         releasetype = dtPharReq.Rows(iFor)("rmc_relesetype").ToString
                         If releasetype = "D" Then
                             If dtPharReq.Rows(iFor)("rmd_occupdate").ToString() <> "" Then
-                                _genFun.ConvertToDate(dtPharReq.Rows(iFor)("rmd_occupdate").ToString(), dec, formate)
+                                _genFun.ConvertToDate(dtPharReq.Rows(iFor)("rmd_occupdate").ToString(), occupyDate, dateFormat)
                             End If
-                            _genFun.ConvertToDate(txtDate.Value, patientdate, formate)
-                            _genFun.ConvertToDate(txtDeathDate.Value, PatientDeath, formate)
-                            If dec > patientdate Then
+                            _genFun.ConvertToDate(txtDate.Value, patientdate, dateFormat)
+                            _genFun.ConvertToDate(txtDeathDate.Value, PatientDeath, dateFormat)
+                            If occupyDate > patientdate Then
                                 _genFun.RunScript(Me, "ShowError('Warning','Discharge date should be greater than room occupy date');", False)
                                 txtPatientNo.Focus()
                                 Exit Sub
@@ -429,8 +429,8 @@ Partial Class IP_DischargeEntry
             End If
             If hfeditpatient.Value = "edit" Or hfeditpatient.Value = "Delete" Then
                 id_status = ""
-                _regstrationbll = New RegistrationBLL()
-                id_status = _regstrationbll.CheckDeathOfPatient(txtPatientNo.Value, 0)
+                _registrationBLL = New RegistrationBLL()
+                id_status = _registrationBLL.CheckDeathOfPatient(txtPatientNo.Value, 0)
                 If Not id_status = "0" Then
                     _genFun.RunScript(Me, "ShowError('Warning','Patient expired. Cannot edit');", False)
                     DdlStatus.Enabled = False
@@ -447,11 +447,11 @@ Partial Class IP_DischargeEntry
             UsCode = CType(Session("UserCode"), String)
             HoCode = CType(Session("HoCode"), String)
             Dim dtpDischargeDate As Date
-            _genFun.ConvertToDate(txtDate.Value.Trim, dtpDischargeDate, formate)
+            _genFun.ConvertToDate(txtDate.Value.Trim, dtpDischargeDate, dateFormat)
 
-            Dim DmcSlNo As String
-            DmcSlNo = _DischargeEntryBLL.SaveDischargeEntry(DeathEntryDet, statusValue, UsCode, Ipno, Sl, dtpDischargeDate, hfdocode.Value, hfbdcode.Value, HoCode, isedit, txtPatientNo.Value, hdnreason.Value)
-            If DmcSlNo = "" Then
+            Dim saveResult As String
+            saveResult = _DischargeEntryBLL.SaveDischargeEntry(DeathEntryDet, statusValue, UsCode, Ipno, Sl, dtpDischargeDate, hfdocode.Value, hfbdcode.Value, HoCode, isedit, txtPatientNo.Value, hdnreason.Value)
+            If saveResult = "" Then
                 objGenFun.RunScript(Me, "ShowError('Info','Data saved successfully');", False)
                 txtDate.Disabled = False
                 DdlStatus.Enabled = True
@@ -462,12 +462,12 @@ Partial Class IP_DischargeEntry
                 End If
                 ClearFields()
                 txtPatientNo.Value = ""
-                BindCompletedPharmacyRequisitionTreeview()
+                BindRequisitionTreeview()
                 txtPatientNo.Focus()
-            ElseIf DmcSlNo = "D" Then
+            ElseIf saveResult = "D" Then
                 ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), DateTime.Now.ToString("yyyyMMddHHmmss") & Rnd(1500), "ShowError('Warning','Discharge time cannot be future time')", True)
-            ElseIf DmcSlNo = "P" Then
-                BindCompletedPharmacyRequisitionTreeview()
+            ElseIf saveResult = "P" Then
+                BindRequisitionTreeview()
                 ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), DateTime.Now.ToString("yyyyMMddHHmmss") & Rnd(1500), "ShowError('Warning','Please cancel pending request')", True)
             Else
                 ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), DateTime.Now.ToString("yyyyMMddHHmmss") & Rnd(1500), "ShowError('Warning','Data cannot be saved')", True)

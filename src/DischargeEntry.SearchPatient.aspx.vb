@@ -83,7 +83,7 @@ Partial Public Class IP_DischargeEntry
             txtDate.Value = Convert.ToDateTime(Date.Now).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " " & Date.Now.ToString("hh:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture)
 
             LoadData(ipno)
-            BindCompletedPharmacyRequisitionTreeview()
+            BindRequisitionTreeview()
             Dim pendingCount As Integer
             ' This reads HdIpno as it stands after LoadData.
             pendingCount = ipadtBLL.GetPendingRequestCount(Me.txtPatientNo.Value, Me.HdIpno.Value, "D")

@@ -44,15 +44,15 @@ Partial Class IP_DischargeEntry
 
     Private Sub GetCompletedSurgeryRequisitionSurgeryDetails(Optional ByVal prslno As String = "", Optional ByVal survalue As String = "")
         Try
-            Dim dtVisitDetails As New DataTable
-            Dim OutDtVisitDetails As New DataTable
-            Dim SetVisitDetails As New DataTable
+            Dim dtRequestedDetails As New DataTable
+            Dim dtSurgeryDetails As New DataTable
+            Dim dtScheduledDetails As New DataTable
             Dim tmpHTML As String = ""
 
             Dim VisitPackages As Integer = 0
             Dim ptInfoBll As New PatientQueryBLL()
             Dim ptsearch As New PatientBLL()
-            Dim Sttmultibilldiv As New StringBuilder()
+            Dim SBsurgery As New StringBuilder()
             Dim NetAmount As Double = 0.00
             Dim _HospitalDto As New HospitalDto()
             Dim _hospitalBll As New HospitalBLL()
@@ -65,25 +65,25 @@ Partial Class IP_DischargeEntry
                 txtPatientNo.Focus()
                 Return
             ElseIf Not (txtPatientNo.Value = "") Then
-                dtVisitDetails = _DischargeEntryBLL.GetCompletedSurgeryRequisitionRequestedDetails(prslno.Trim)
-                OutDtVisitDetails = _DischargeEntryBLL.GetCompletedSurgeryRequisitionSurgeryDetails(prslno.Trim)
-                SetVisitDetails = _DischargeEntryBLL.GetScheduledSurgeryRequisitionSurgeryDetails(prslno.Trim)
+                dtRequestedDetails = _DischargeEntryBLL.GetCompletedSurgeryRequisitionRequestedDetails(prslno.Trim)
+                dtSurgeryDetails = _DischargeEntryBLL.GetCompletedSurgeryRequisitionSurgeryDetails(prslno.Trim)
+                dtScheduledDetails = _DischargeEntryBLL.GetScheduledSurgeryRequisitionSurgeryDetails(prslno.Trim)
                 hfcanslno.Value = prslno.ToString()
             End If
 
-            Dim statuss As String = ""
+            Dim requestStatus As String = ""
 
             If survalue = "SrReq" Then
-                statuss = "Requested"
+                requestStatus = "Requested"
             ElseIf survalue = "Srack" Then
-                statuss = "Acknowledged"
+                requestStatus = "Acknowledged"
             ElseIf survalue = "Srsch" Then
-                statuss = "Scheduled"
+                requestStatus = "Scheduled"
             End If
             'If Surgery completed then retrieve data
 
             If survalue = "Srcom" Then
-                If (dtVisitDetails.Rows.Count = 0 And OutDtVisitDetails.Rows.Count = 0) Then
+                If (dtRequestedDetails.Rows.Count = 0 And dtSurgeryDetails.Rows.Count = 0) Then
                     PatientDetails.Visible = True
                     ptVisit.Visible = False
                     txtPatientNo.Focus()
@@ -97,64 +97,64 @@ Partial Class IP_DischargeEntry
 
                 colnstatus = ""
 
-                If dtVisitDetails.Rows.Count > 0 Then
-                    If dtVisitDetails.Rows(0).Item("SRC_PRIORITY").ToString = "L" Then
+                If dtRequestedDetails.Rows.Count > 0 Then
+                    If dtRequestedDetails.Rows(0).Item("SRC_PRIORITY").ToString = "L" Then
                         priority = "Low"
-                    ElseIf dtVisitDetails.Rows(0).Item("SRC_PRIORITY").ToString = "H" Then
+                    ElseIf dtRequestedDetails.Rows(0).Item("SRC_PRIORITY").ToString = "H" Then
                         priority = "High"
                     End If
                 End If
 
 
-                Sttmultibilldiv.Append("")
+                SBsurgery.Append("")
 
                 searchResult = ""
 
-                If dtVisitDetails.Rows.Count > 0 Then
+                If dtRequestedDetails.Rows.Count > 0 Then
 
-                    Sttmultibilldiv.AppendLine("<h1 style='font-size: 17px;margin-top: 1%;margin-left: 1%;'> Surgery Requisition Details</h1>")
-                    Sttmultibilldiv.AppendLine("        <table id='tblproList' style='width:80%; height:300px;top: expression(this.parentNode.parentNode.parentNode.scrollTop-1);'>")
+                    SBsurgery.AppendLine("<h1 style='font-size: 17px;margin-top: 1%;margin-left: 1%;'> Surgery Requisition Details</h1>")
+                    SBsurgery.AppendLine("        <table id='tblproList' style='width:80%; height:300px;top: expression(this.parentNode.parentNode.parentNode.scrollTop-1);'>")
 
-                    Sttmultibilldiv.AppendLine("    <thead>")
-                    Sttmultibilldiv.AppendLine("<th colspan='5' style='font-size: 17px;margin-top: 1%;margin-left: 1%;text-align: center;'> Requested Information</th>")
-                    Sttmultibilldiv.AppendLine("      <tr style='background-color :white ;height:20px;border-bottom-color: black;border-bottom-width: .5em;' >")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Request# :</td><td style='text-align: left;'>" & prslno & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
-                                               "<td style='width:0px;text-align: left;'>Request Date :</td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("RQ_DATE").ToString & "</td></tr>")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Surgery :</td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("SRC_DESC").ToString & "</th> <th style='text-align: center;color: red;'>" & colnstatus & "</td>" &
-                                              "<td style='width:0px;text-align: left;'>Date :</td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("RQ_SURDATE").ToString & "</td></tr>")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Req. Doctor :</td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("DOC_NAME").ToString & "</td></tr>")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Status :</td><td style='text-align: left;'>Completed</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
+                    SBsurgery.AppendLine("    <thead>")
+                    SBsurgery.AppendLine("<th colspan='5' style='font-size: 17px;margin-top: 1%;margin-left: 1%;text-align: center;'> Requested Information</th>")
+                    SBsurgery.AppendLine("      <tr style='background-color :white ;height:20px;border-bottom-color: black;border-bottom-width: .5em;' >")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Request# :</td><td style='text-align: left;'>" & prslno & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
+                                               "<td style='width:0px;text-align: left;'>Request Date :</td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("RQ_DATE").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Surgery :</td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("SRC_DESC").ToString & "</th> <th style='text-align: center;color: red;'>" & colnstatus & "</td>" &
+                                              "<td style='width:0px;text-align: left;'>Date :</td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("RQ_SURDATE").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Req. Doctor :</td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("DOC_NAME").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Status :</td><td style='text-align: left;'>Completed</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
                                                "<td style='width:0px;text-align: left;'>Priority :</td><td style='text-align: left;'>" & priority & "</td></tr>")
 
-                    Sttmultibilldiv.AppendLine("      <tr ><td style='text-align: left;'>Request User : </td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("USC_NAME").ToString & "</td> <td style='text-align: left;'>" & billno & "</td>" &
-                                                               "</td><td style='text-align: left;'>Outlet : </td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("OUC_DESC").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr ><td style='text-align: left;'>Request User : </td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("USC_NAME").ToString & "</td> <td style='text-align: left;'>" & billno & "</td>" &
+                                                               "</td><td style='text-align: left;'>Outlet : </td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("OUC_DESC").ToString & "</td></tr>")
 
-                    Sttmultibilldiv.AppendLine("      <tr ><td colspan='8'><div style='width:100%;border: 1px solid;'></div></td></tr>")
-
-                End If
-                If OutDtVisitDetails.Rows.Count > 0 Then
-
-
-                    Sttmultibilldiv.AppendLine("<th colspan='5' style='font-size: 17px;margin-top: 1%;margin-left: 1%;text-align: center;'>Surgery Information</th>")
-                    Sttmultibilldiv.AppendLine("        <table id='tblproList' style='width:80%; height:300px;top: expression(this.parentNode.parentNode.parentNode.scrollTop-1);'>")
-
-                    Sttmultibilldiv.AppendLine("    <thead>")
-                    Sttmultibilldiv.AppendLine("      <tr style='background-color :white ;height:20px;border-bottom-color: black;border-bottom-width: .5em;' >")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Theater :</td><td style='text-align: left;'>" & OutDtVisitDetails.Rows(0).Item("THC_DESC").ToString & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
-                                               "<td style='width:0px;text-align: left;'>Surgery Date. :</td><td style='padding-right:139px;text-align: left;'>" & OutDtVisitDetails.Rows(0).Item("SRD_DATE").ToString & "</td></tr>")
-
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Surgery :</td><td style='text-align: left;'>" & OutDtVisitDetails.Rows(0).Item("SRC_DESC").ToString & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
-                                               "<td style='width:0px;text-align: left;'>Hour :</td><td style='text-align: left;'>" & OutDtVisitDetails.Rows(0).Item("SRN_HOURS").ToString & "</td></tr>")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Req. Doctor :</td><td  style='text-align: left;'>" & OutDtVisitDetails.Rows(0).Item("DOC_NAME").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr ><td colspan='8'><div style='width:100%;border: 1px solid;'></div></td></tr>")
 
                 End If
-                Sttmultibilldiv.AppendLine("      <tr ><td colspan='5'><div style='width:100%;border: 1px solid;'></div></td></tr>")
-                Sttmultibilldiv.AppendLine("        </tbody></table>")
+                If dtSurgeryDetails.Rows.Count > 0 Then
 
-                tmpHTML = tmpHTML.Replace("[item List]", Sttmultibilldiv.ToString())
-                ptVisit.InnerHtml = Sttmultibilldiv.ToString()
+
+                    SBsurgery.AppendLine("<th colspan='5' style='font-size: 17px;margin-top: 1%;margin-left: 1%;text-align: center;'>Surgery Information</th>")
+                    SBsurgery.AppendLine("        <table id='tblproList' style='width:80%; height:300px;top: expression(this.parentNode.parentNode.parentNode.scrollTop-1);'>")
+
+                    SBsurgery.AppendLine("    <thead>")
+                    SBsurgery.AppendLine("      <tr style='background-color :white ;height:20px;border-bottom-color: black;border-bottom-width: .5em;' >")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Theater :</td><td style='text-align: left;'>" & dtSurgeryDetails.Rows(0).Item("THC_DESC").ToString & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
+                                               "<td style='width:0px;text-align: left;'>Surgery Date. :</td><td style='padding-right:139px;text-align: left;'>" & dtSurgeryDetails.Rows(0).Item("SRD_DATE").ToString & "</td></tr>")
+
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Surgery :</td><td style='text-align: left;'>" & dtSurgeryDetails.Rows(0).Item("SRC_DESC").ToString & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
+                                               "<td style='width:0px;text-align: left;'>Hour :</td><td style='text-align: left;'>" & dtSurgeryDetails.Rows(0).Item("SRN_HOURS").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Req. Doctor :</td><td  style='text-align: left;'>" & dtSurgeryDetails.Rows(0).Item("DOC_NAME").ToString & "</td></tr>")
+
+                End If
+                SBsurgery.AppendLine("      <tr ><td colspan='5'><div style='width:100%;border: 1px solid;'></div></td></tr>")
+                SBsurgery.AppendLine("        </tbody></table>")
+
+                tmpHTML = tmpHTML.Replace("[item List]", SBsurgery.ToString())
+                ptVisit.InnerHtml = SBsurgery.ToString()
             ElseIf survalue = "SrReq" Or survalue = "Srack" Then
-                If (dtVisitDetails.Rows.Count > 0) Then
+                If (dtRequestedDetails.Rows.Count > 0) Then
 
 
                     Dim colnstatus As String = ""
@@ -164,43 +164,43 @@ Partial Class IP_DischargeEntry
 
                     colnstatus = ""
 
-                    If dtVisitDetails.Rows(0).Item("SRC_PRIORITY").ToString = "L" Then
+                    If dtRequestedDetails.Rows(0).Item("SRC_PRIORITY").ToString = "L" Then
                         priority = "Low"
-                    ElseIf dtVisitDetails.Rows(0).Item("SRC_PRIORITY").ToString = "H" Then
+                    ElseIf dtRequestedDetails.Rows(0).Item("SRC_PRIORITY").ToString = "H" Then
                         priority = "High"
                     End If
 
 
-                    Sttmultibilldiv.Append("")
+                    SBsurgery.Append("")
 
                     searchResult = ""
 
 
-                    Sttmultibilldiv.AppendLine("<h1 style='font-size: 17px;margin-top: 1%;margin-left: 1%;'> Surgery Requisition Details</h1>")
-                    Sttmultibilldiv.AppendLine("        <table id='tblproList' style='width:80%; height:300px;top: expression(this.parentNode.parentNode.parentNode.scrollTop-1);'>")
+                    SBsurgery.AppendLine("<h1 style='font-size: 17px;margin-top: 1%;margin-left: 1%;'> Surgery Requisition Details</h1>")
+                    SBsurgery.AppendLine("        <table id='tblproList' style='width:80%; height:300px;top: expression(this.parentNode.parentNode.parentNode.scrollTop-1);'>")
 
-                    Sttmultibilldiv.AppendLine("    <thead>")
-                    Sttmultibilldiv.AppendLine("<th colspan='5' style='font-size: 17px;margin-top: 1%;margin-left: 1%;text-align: center;'> Requested Information</th>")
-                    Sttmultibilldiv.AppendLine("      <tr style='background-color :white ;height:20px;border-bottom-color: black;border-bottom-width: .5em;' >")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Request# :</td><td style='text-align: left;'>" & prslno & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
-                                               "<td style='width:0px;text-align: left;'>Request Date :</td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("RQ_DATE").ToString & "</td></tr>")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Surgery :</td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("SRC_DESC").ToString & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
-                                              "<td style='width:0px;text-align: left;'>Surgery Date :</td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("RQ_SURDATE").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("    <thead>")
+                    SBsurgery.AppendLine("<th colspan='5' style='font-size: 17px;margin-top: 1%;margin-left: 1%;text-align: center;'> Requested Information</th>")
+                    SBsurgery.AppendLine("      <tr style='background-color :white ;height:20px;border-bottom-color: black;border-bottom-width: .5em;' >")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Request# :</td><td style='text-align: left;'>" & prslno & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
+                                               "<td style='width:0px;text-align: left;'>Request Date :</td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("RQ_DATE").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Surgery :</td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("SRC_DESC").ToString & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
+                                              "<td style='width:0px;text-align: left;'>Surgery Date :</td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("RQ_SURDATE").ToString & "</td></tr>")
 
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Req. Doctor :</td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("DOC_NAME").ToString & "</td></tr>")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Status :</td><td style='text-align: left;'>" & statuss & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Req. Doctor :</td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("DOC_NAME").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Status :</td><td style='text-align: left;'>" & requestStatus & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
                                                "<td style='width:0px;text-align: left;'>Priority :</td><td style='text-align: left;'>" & priority & "</td></tr>")
 
-                    Sttmultibilldiv.AppendLine("      <tr ><td style='text-align: left;'>Request User : </td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("USC_NAME").ToString & "</td> <td style='text-align: left;'>" & billno & "</td>" &
-                                                               "</td><td style='text-align: left;'>Outlet : </td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("OUC_DESC").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr ><td style='text-align: left;'>Request User : </td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("USC_NAME").ToString & "</td> <td style='text-align: left;'>" & billno & "</td>" &
+                                                               "</td><td style='text-align: left;'>Outlet : </td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("OUC_DESC").ToString & "</td></tr>")
 
-                    Sttmultibilldiv.AppendLine("      <tr ><td colspan='5'><div style='width:100%;border: 1px solid;'></div></td></tr>")
+                    SBsurgery.AppendLine("      <tr ><td colspan='5'><div style='width:100%;border: 1px solid;'></div></td></tr>")
 
 
-                    Sttmultibilldiv.AppendLine("        </tbody></table>")
+                    SBsurgery.AppendLine("        </tbody></table>")
 
-                    tmpHTML = tmpHTML.Replace("[item List]", Sttmultibilldiv.ToString())
-                    ptVisit.InnerHtml = Sttmultibilldiv.ToString()
+                    tmpHTML = tmpHTML.Replace("[item List]", SBsurgery.ToString())
+                    ptVisit.InnerHtml = SBsurgery.ToString()
                 Else
 
                     PatientDetails.Visible = True
@@ -210,7 +210,7 @@ Partial Class IP_DischargeEntry
 
                 End If
             ElseIf survalue = "Srsch" Then
-                If (dtVisitDetails.Rows.Count = 0 And SetVisitDetails.Rows.Count = 0) Then
+                If (dtRequestedDetails.Rows.Count = 0 And dtScheduledDetails.Rows.Count = 0) Then
                     PatientDetails.Visible = True
                     ptVisit.Visible = False
                     txtPatientNo.Focus()
@@ -224,66 +224,66 @@ Partial Class IP_DischargeEntry
 
                 colnstatus = ""
 
-                If dtVisitDetails.Rows.Count > 0 Then
-                    If dtVisitDetails.Rows(0).Item("SRC_PRIORITY").ToString = "L" Then
+                If dtRequestedDetails.Rows.Count > 0 Then
+                    If dtRequestedDetails.Rows(0).Item("SRC_PRIORITY").ToString = "L" Then
                         priority = "Low"
-                    ElseIf dtVisitDetails.Rows(0).Item("SRC_PRIORITY").ToString = "H" Then
+                    ElseIf dtRequestedDetails.Rows(0).Item("SRC_PRIORITY").ToString = "H" Then
                         priority = "High"
                     End If
                 End If
 
 
-                Sttmultibilldiv.Append("")
+                SBsurgery.Append("")
 
                 searchResult = ""
 
                 'If Surgery Scheduled and prerequisite acknowledged or only Prerequisite acknowledged then retrieve below data
 
-                If dtVisitDetails.Rows.Count > 0 Then
+                If dtRequestedDetails.Rows.Count > 0 Then
 
-                    Sttmultibilldiv.AppendLine("<h1 style='font-size: 17px;margin-top: 1%;margin-left: 1%;'> Surgery Requisition Details</h1>")
-                    Sttmultibilldiv.AppendLine("        <table id='tblproList' style='width:80%; height:300px;top: expression(this.parentNode.parentNode.parentNode.scrollTop-1);'>")
+                    SBsurgery.AppendLine("<h1 style='font-size: 17px;margin-top: 1%;margin-left: 1%;'> Surgery Requisition Details</h1>")
+                    SBsurgery.AppendLine("        <table id='tblproList' style='width:80%; height:300px;top: expression(this.parentNode.parentNode.parentNode.scrollTop-1);'>")
 
-                    Sttmultibilldiv.AppendLine("    <thead>")
-                    Sttmultibilldiv.AppendLine("<th colspan='5' style='font-size: 17px;margin-top: 1%;margin-left: 1%;text-align: center;'> Requested Information</th>")
-                    Sttmultibilldiv.AppendLine("      <tr style='background-color :white ;height:20px;border-bottom-color: black;border-bottom-width: .5em;' >")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Request# :</td><td style='text-align: left;'>" & prslno & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
-                                               "<td style='width:0px;text-align: left;'>Request Date :</td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("RQ_DATE").ToString.Trim & "</td></tr>")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Surgery :</td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("SRC_DESC").ToString.Trim & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
-                                               "<td style='width:0px;text-align: left;'>Surgery Date :</td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("RQ_SURDATE").ToString & "</td></tr>")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Req. Doctor :</td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("DOC_NAME").ToString.Trim & "</td></tr>")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Status :</td><td style='text-align: left;'>" & statuss & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
+                    SBsurgery.AppendLine("    <thead>")
+                    SBsurgery.AppendLine("<th colspan='5' style='font-size: 17px;margin-top: 1%;margin-left: 1%;text-align: center;'> Requested Information</th>")
+                    SBsurgery.AppendLine("      <tr style='background-color :white ;height:20px;border-bottom-color: black;border-bottom-width: .5em;' >")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Request# :</td><td style='text-align: left;'>" & prslno & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
+                                               "<td style='width:0px;text-align: left;'>Request Date :</td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("RQ_DATE").ToString.Trim & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Surgery :</td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("SRC_DESC").ToString.Trim & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
+                                               "<td style='width:0px;text-align: left;'>Surgery Date :</td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("RQ_SURDATE").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Req. Doctor :</td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("DOC_NAME").ToString.Trim & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Status :</td><td style='text-align: left;'>" & requestStatus & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
                                                "<td style='width:0px;text-align: left;'>Priority :</td><td style='text-align: left;'>" & priority & "</td></tr>")
 
-                    Sttmultibilldiv.AppendLine("      <tr ><td style='text-align: left;'>Request User : </td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("USC_NAME").ToString.Trim & "</td> <td style='text-align: left;'>" & billno & "</td>" &
-                                                               "</td><td style='text-align: left;'>Outlet : </td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("OUC_DESC").ToString.Trim & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr ><td style='text-align: left;'>Request User : </td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("USC_NAME").ToString.Trim & "</td> <td style='text-align: left;'>" & billno & "</td>" &
+                                                               "</td><td style='text-align: left;'>Outlet : </td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("OUC_DESC").ToString.Trim & "</td></tr>")
 
-                    Sttmultibilldiv.AppendLine("      <tr ><th colspan='8'><div style='width:100%;border: 1px solid;'></div></td></tr>")
+                    SBsurgery.AppendLine("      <tr ><th colspan='8'><div style='width:100%;border: 1px solid;'></div></td></tr>")
                 End If
-                If SetVisitDetails.Rows.Count > 0 Then
+                If dtScheduledDetails.Rows.Count > 0 Then
 
 
-                    Sttmultibilldiv.AppendLine("<th colspan='5' style='font-size: 17px;margin-top: 1%;margin-left: 1%;text-align: center;'>Scheduled Information</th>")
-                    Sttmultibilldiv.AppendLine("        <table id='tblproList' style='width:80%; height:300px;top: expression(this.parentNode.parentNode.parentNode.scrollTop-1);'>")
+                    SBsurgery.AppendLine("<th colspan='5' style='font-size: 17px;margin-top: 1%;margin-left: 1%;text-align: center;'>Scheduled Information</th>")
+                    SBsurgery.AppendLine("        <table id='tblproList' style='width:80%; height:300px;top: expression(this.parentNode.parentNode.parentNode.scrollTop-1);'>")
 
-                    Sttmultibilldiv.AppendLine("    <thead>")
-                    Sttmultibilldiv.AppendLine("      <tr style='background-color :white ;height:20px;border-bottom-color: black;border-bottom-width: .5em;' >")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Theater :</td><td style='text-align: left;width: 29%'>" & SetVisitDetails.Rows(0).Item("THC_DESC").ToString & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
-                                               "<td style='width:0px;text-align: left;'>Surgery Date. :</td><td style='text-align: left;'>" & SetVisitDetails.Rows(0).Item("TBD_DATE").ToString & "</td></tr>")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Surgery :</td><td  style='text-align: left;'>" & SetVisitDetails.Rows(0).Item("SRC_DESC").ToString & "</td></tr>")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Date:</td><td style='text-align: left;'>" & SetVisitDetails.Rows(0).Item("BKD_DATE").ToString & "</td> <td></td><td style='text-align: left'>To:</td><td style='text-align: left;'>" & SetVisitDetails.Rows(0).Item("TBD_ENDDATE").ToString & "</td></tr>")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Doctor :</td><td  style='text-align: left;'>" & SetVisitDetails.Rows(0).Item("DOC_NAME").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("    <thead>")
+                    SBsurgery.AppendLine("      <tr style='background-color :white ;height:20px;border-bottom-color: black;border-bottom-width: .5em;' >")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Theater :</td><td style='text-align: left;width: 29%'>" & dtScheduledDetails.Rows(0).Item("THC_DESC").ToString & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
+                                               "<td style='width:0px;text-align: left;'>Surgery Date. :</td><td style='text-align: left;'>" & dtScheduledDetails.Rows(0).Item("TBD_DATE").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Surgery :</td><td  style='text-align: left;'>" & dtScheduledDetails.Rows(0).Item("SRC_DESC").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Date:</td><td style='text-align: left;'>" & dtScheduledDetails.Rows(0).Item("BKD_DATE").ToString & "</td> <td></td><td style='text-align: left'>To:</td><td style='text-align: left;'>" & dtScheduledDetails.Rows(0).Item("TBD_ENDDATE").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Doctor :</td><td  style='text-align: left;'>" & dtScheduledDetails.Rows(0).Item("DOC_NAME").ToString & "</td></tr>")
 
                 End If
-                Sttmultibilldiv.AppendLine("      <tr ><td colspan='5'><div style='width:100%;border: 1px solid;'></div></td></tr>")
-                Sttmultibilldiv.AppendLine("        </tbody></table>")
+                SBsurgery.AppendLine("      <tr ><td colspan='5'><div style='width:100%;border: 1px solid;'></div></td></tr>")
+                SBsurgery.AppendLine("        </tbody></table>")
 
-                tmpHTML = tmpHTML.Replace("[item List]", Sttmultibilldiv.ToString())
-                ptVisit.InnerHtml = Sttmultibilldiv.ToString()
+                tmpHTML = tmpHTML.Replace("[item List]", SBsurgery.ToString())
+                ptVisit.InnerHtml = SBsurgery.ToString()
 
             ElseIf survalue = "SrCan" Then
                 ' If Surgery is canceled then retrieve below data
-                If (dtVisitDetails.Rows.Count = 0) Then
+                If (dtRequestedDetails.Rows.Count = 0) Then
                     PatientDetails.Visible = True
                     ptVisit.Visible = False
                     txtPatientNo.Focus()
@@ -298,41 +298,41 @@ Partial Class IP_DischargeEntry
 
                 colnstatus = ""
 
-                If dtVisitDetails.Rows(0).Item("SRC_PRIORITY").ToString = "L" Then
+                If dtRequestedDetails.Rows(0).Item("SRC_PRIORITY").ToString = "L" Then
                     priority = "Low"
-                ElseIf dtVisitDetails.Rows(0).Item("SRC_PRIORITY").ToString = "H" Then
+                ElseIf dtRequestedDetails.Rows(0).Item("SRC_PRIORITY").ToString = "H" Then
                     priority = "High"
                 End If
 
 
-                Sttmultibilldiv.Append("")
+                SBsurgery.Append("")
 
                 searchResult = ""
 
-                If dtVisitDetails.Rows.Count > 0 Then
+                If dtRequestedDetails.Rows.Count > 0 Then
 
-                    Sttmultibilldiv.AppendLine("<h1 style='font-size: 17px;margin-top: 1%;margin-left: 1%;'> Surgery Cancelled Details</h1>")
-                    Sttmultibilldiv.AppendLine("        <table id='tblproList' style='width:80%; height:300px;top: expression(this.parentNode.parentNode.parentNode.scrollTop-1);'>")
+                    SBsurgery.AppendLine("<h1 style='font-size: 17px;margin-top: 1%;margin-left: 1%;'> Surgery Cancelled Details</h1>")
+                    SBsurgery.AppendLine("        <table id='tblproList' style='width:80%; height:300px;top: expression(this.parentNode.parentNode.parentNode.scrollTop-1);'>")
 
-                    Sttmultibilldiv.AppendLine("    <thead>")
-                    Sttmultibilldiv.AppendLine("<th colspan='5' style='font-size: 17px;margin-top: 1%;margin-left: 1%;text-align: center;'> Requested Information</th>")
-                    Sttmultibilldiv.AppendLine("      <tr style='background-color :white ;height:20px;border-bottom-color: black;border-bottom-width: .5em;' >")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Request# :</td><td style='text-align: left;'>" & prslno & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
-                                               "<td style='width:0px;text-align: left;'>Request Date:</td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("RQ_DATE").ToString & "</td></tr>")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Surgery :</td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("SRC_DESC").ToString & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
-                                               "<td style='width:0px;text-align: left;'>Date :</td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("RQ_SURDATE").ToString & "</td></tr>")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Req. Doctor :</td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("DOC_NAME").ToString & "</td></tr>")
-                    Sttmultibilldiv.AppendLine("      <tr><td style='width:12%;text-align: left;'>Status :</td><td style='text-align: left;'>Cancelled</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
+                    SBsurgery.AppendLine("    <thead>")
+                    SBsurgery.AppendLine("<th colspan='5' style='font-size: 17px;margin-top: 1%;margin-left: 1%;text-align: center;'> Requested Information</th>")
+                    SBsurgery.AppendLine("      <tr style='background-color :white ;height:20px;border-bottom-color: black;border-bottom-width: .5em;' >")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Request# :</td><td style='text-align: left;'>" & prslno & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
+                                               "<td style='width:0px;text-align: left;'>Request Date:</td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("RQ_DATE").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Surgery :</td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("SRC_DESC").ToString & "</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
+                                               "<td style='width:0px;text-align: left;'>Date :</td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("RQ_SURDATE").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Req. Doctor :</td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("DOC_NAME").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr><td style='width:12%;text-align: left;'>Status :</td><td style='text-align: left;'>Cancelled</td> <td style='text-align: center;color: red;'>" & colnstatus & "</td>" &
                                                "<td style='width:0px;text-align: left;'>Priority :</td><td style='text-align: left;'>" & priority & "</td></tr>")
-                    Sttmultibilldiv.AppendLine("      <tr ><td style='text-align: left;'>Request User : </td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("USC_NAME").ToString & "</th> <th style='text-align: left;'>" & billno & "</td>" &
-                                                            "</td><td style='text-align: left;'>Outlet : </td><td style='text-align: left;'>" & dtVisitDetails.Rows(0).Item("OUC_DESC").ToString & "</td></tr>")
+                    SBsurgery.AppendLine("      <tr ><td style='text-align: left;'>Request User : </td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("USC_NAME").ToString & "</th> <th style='text-align: left;'>" & billno & "</td>" &
+                                                            "</td><td style='text-align: left;'>Outlet : </td><td style='text-align: left;'>" & dtRequestedDetails.Rows(0).Item("OUC_DESC").ToString & "</td></tr>")
 
 
-                    Sttmultibilldiv.AppendLine("      <tr ><td colspan='5'><div style='width:100%;border: 1px solid;'></div></td></tr>")
-                    Sttmultibilldiv.AppendLine("        </tbody></table>")
+                    SBsurgery.AppendLine("      <tr ><td colspan='5'><div style='width:100%;border: 1px solid;'></div></td></tr>")
+                    SBsurgery.AppendLine("        </tbody></table>")
 
-                    tmpHTML = tmpHTML.Replace("[item List]", Sttmultibilldiv.ToString())
-                    ptVisit.InnerHtml = Sttmultibilldiv.ToString()
+                    tmpHTML = tmpHTML.Replace("[item List]", SBsurgery.ToString())
+                    ptVisit.InnerHtml = SBsurgery.ToString()
                 End If
 
             End If

@@ -285,7 +285,7 @@ Partial Class IP_DischargeEntry
             If strslno <> "" Then
                 _DischargeEntryBLL.CancelDischargeRequest(strslno, strStatus, Session("UserCode"))
                 ' Rebinds the tree so the cancelled request moves under its new status.
-                BindCompletedPharmacyRequisitionTreeview()
+                BindRequisitionTreeview()
 
                 PatientDetails.Visible = True
                 ptVisit.Visible = False
@@ -304,11 +304,11 @@ Partial Class IP_DischargeEntry
             Dim deathslno As String = ""
             Dim strno As String = ""
             strno = txtPatientSearch.Value
-            Dim patientNYS As String = txtPatientSearch.Value
+            Dim patientNo As String = txtPatientSearch.Value
             ' The converted number is written back so the search and discharge lookup below use
             ' the same form.
-            patientNYS = New PatientBLL().PatientNumberConvert(patientNYS.Trim())
-            txtPatientSearch.Value = patientNYS
+            patientNo = New PatientBLL().PatientNumberConvert(patientNo.Trim())
+            txtPatientSearch.Value = patientNo
             If txtPatientSearch.Value <> "" Then
                 isedit = True
 
@@ -331,7 +331,7 @@ Partial Class IP_DischargeEntry
                 tvwDischarge.DataSource = Nothing
                 tvwDischarge.DataBind()
                 txtPatientNo.Focus()
-                BindCompletedPharmacyRequisitionTreeview()
+                BindRequisitionTreeview()
                 Exit Sub
             End If
 

@@ -34,40 +34,40 @@ Partial Class IP_DischargeEntry
             ' a capital D.
             hfeditpatient.Value = "Delete"
 
-            Dim reason As New ApplogDto
+            Dim oApplogDto As New ApplogDto
 
-            reason.APC_MODULE = "IP"
-            reason.APC_DOCNO = HdIpno.Value
-            reason.APC_TYPE = "DISCHARGE ENTRY"
-            reason.APC_BEFORE = ""
-            reason.APC_ACTION = "C"
-            reason.APC_AFTER = ""
-            reason.PT_NO = txtPatientNo.Value
-            reason.US_CODE = Session("UserCode").ToString()
+            oApplogDto.APC_MODULE = "IP"
+            oApplogDto.APC_DOCNO = HdIpno.Value
+            oApplogDto.APC_TYPE = "DISCHARGE ENTRY"
+            oApplogDto.APC_BEFORE = ""
+            oApplogDto.APC_ACTION = "C"
+            oApplogDto.APC_AFTER = ""
+            oApplogDto.PT_NO = txtPatientNo.Value
+            oApplogDto.US_CODE = Session("UserCode").ToString()
             ' Apostrophes are taken out of the reason before it is stored, so "patient's request"
             ' is recorded as "patients request".
-            reason.APC_REASON = hdnreason.Value.Replace("'", "")
-            reason.apc_mhcode = Session("HoCode").ToString()
+            oApplogDto.APC_REASON = hdnreason.Value.Replace("'", "")
+            oApplogDto.apc_mhcode = Session("HoCode").ToString()
             ' This uses the _genFun field, not the local genFun. The field must be assigned before
             ' this handler runs, since the Catch block also logs through it.
-            reason.APC_MACHINE = _genFun.GetClientIPAddress()
+            oApplogDto.APC_MACHINE = _genFun.GetClientIPAddress()
             ' In ASP.NET this is the account the server process runs under, not the web user. The
             ' web user is recorded in US_CODE.
-            reason.APC_OSUSER = Environment.UserName
+            oApplogDto.APC_OSUSER = Environment.UserName
 
             ' Request("Module") reads query string, form, cookie and server variables in that
             ' order. For example, Module=IP gives "WEBMODULE-IP " followed by the version number,
             ' and a missing Module leaves "WEBMODULE- ".
-            reason.APC_MODULEFROM = "WEBMODULE-" & Request("Module") & " " & AssemblyInfo.GetVersionNumber
+            oApplogDto.APC_MODULEFROM = "WEBMODULE-" & Request("Module") & " " & AssemblyInfo.GetVersionNumber
 
-            Dim _queryStatus As Boolean = _DischargeEntryBLL.DeleteDischargeEntry(str_UserCode, str_ipno, str_slno, hfbdcode.Value, str_hocode, txtPatientNo.Value, reason)
+            Dim _queryStatus As Boolean = _DischargeEntryBLL.DeleteDischargeEntry(str_UserCode, str_ipno, str_slno, hfbdcode.Value, str_hocode, txtPatientNo.Value, oApplogDto)
             ' The string "true" converts to Boolean True for this comparison, so this tests the
             ' flag returned by the delete.
             If _queryStatus = "true" Then
                 genFun.RunScript(Me, "ShowError('Info','Data Deleted Successfully');", False)
                 ClearFields()
                 txtPatientNo.Value = ""
-                BindCompletedPharmacyRequisitionTreeview()
+                BindRequisitionTreeview()
                 txtPatientNo.Focus()
             Else
                 ' The key joins a timestamp with a random number, so each warning gets its own
@@ -88,11 +88,11 @@ Partial Class IP_DischargeEntry
     Public Sub LoadData(Optional ipno As String = "")
         Try
             ClearFields()
-            Dim _IPAlmsg As New IPAdmissionBLL
+            Dim _ipAdmissionBLL As New IPAdmissionBLL
             Dim _registrationBLL As RegistrationBLL
             Dim _DeathEntryDto As New DeathEntryDto
             If ipno = "" Then
-                HdIpno.Value = _IPAlmsg.getipno(txtPatientNo.Value, Session("HoCode"))
+                HdIpno.Value = _ipAdmissionBLL.getipno(txtPatientNo.Value, Session("HoCode"))
             Else
                 HdIpno.Value = ipno
             End If
