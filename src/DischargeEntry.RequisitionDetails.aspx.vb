@@ -15,9 +15,6 @@ Partial Class IP_DischargeEntry
 
     Protected WithEvents ptVisit As System.Web.UI.HtmlControls.HtmlGenericControl
 
-#Region "Private Variables"
-#End Region
-
 #Region "Get Pharmacy Requisition Pending Details"
     ''' <summary>
     ''' Renders the pending medicine requisition identified by slno into ptVisit as an HTML table.
@@ -27,18 +24,13 @@ Partial Class IP_DischargeEntry
     Private Sub GetPharmacyRequisitionPendingDetails(Optional ByVal slno As String = "")
         Try
             Dim dtpending As New DataTable
-            Dim Item As String = ""
             Dim i As Integer = 0
-            Dim pQuery As New PatientQueryBLL()
-            Dim Patient As New PatientBLL()
 
             Dim SBpending As New StringBuilder
-            Dim treAmt = 0.0
 
-            Dim dtHosInfo As New HospitalDto
+            Dim dtHosInfo As HospitalDto
             Dim hBll As New HospitalBLL
             Dim cri As New Criteria
-            Dim cancel As String = ""
 
             ' This runs before the patient check, so a failure here goes to the catch block. The
             ' section is then not rendered even when a patient ID is present.
@@ -121,7 +113,6 @@ Partial Class IP_DischargeEntry
                 Next
                 SBpending.AppendLine("      <tr ><td colspan='5'><div style='width:100%;border: 1px solid;'></div></td></tr>")
                 SBpending.AppendLine("        </tbody></table>")
-                Item = Item.Replace("[item List]", SBpending.ToString)
                 ' The whole section, including heading and header, replaces ptVisit's content.
                 ' Only the last of these three methods to run in a request stays visible.
                 ptVisit.InnerHtml = SBpending.ToString
@@ -129,7 +120,6 @@ Partial Class IP_DischargeEntry
                 ' With no rows, the heading and header are still rendered, so the user sees an
                 ' empty item list rather than no section.
                 SBpending.AppendLine("        </tbody></table>")
-                Item = Item.Replace("[item List]", SBpending.ToString)
                 ptVisit.InnerHtml = SBpending.ToString
             End If
         Catch ex As Exception
@@ -152,18 +142,13 @@ Partial Class IP_DischargeEntry
     Private Sub GetPharmacyRefundRequisitionPendingDetails(Optional ByVal slno As String = "")
         Try
             Dim dtpending As New DataTable
-            Dim Item As String = ""
             Dim i As Integer = 0
-            Dim pQuery As New PatientQueryBLL()
-            Dim Patient As New PatientBLL()
 
             Dim SBpending As New StringBuilder
-            Dim treAmt = 0.0
 
-            Dim dtHosInfo As New HospitalDto
+            Dim dtHosInfo As HospitalDto
             Dim hBll As New HospitalBLL
             Dim cri As New Criteria
-            Dim cancel As String = ""
 
             dtHosInfo = hBll.Retrieve(cri)(0)
 
@@ -229,11 +214,9 @@ Partial Class IP_DischargeEntry
                 Next
                 SBpending.AppendLine("      <tr ><td colspan='5'><div style='width:100%;border: 1px solid;'></div></td></tr>")
                 SBpending.AppendLine("        </tbody></table>")
-                Item = Item.Replace("[item List]", SBpending.ToString)
                 ptVisit.InnerHtml = SBpending.ToString
             Else
                 SBpending.AppendLine("        </tbody></table>")
-                Item = Item.Replace("[item List]", SBpending.ToString)
                 ptVisit.InnerHtml = SBpending.ToString
             End If
         Catch ex As Exception
@@ -253,15 +236,11 @@ Partial Class IP_DischargeEntry
     Private Sub GetProcedureRequisitionPendingDetails(Optional ByVal prslno As String = "")
         Try
             Dim dtpendingProc As New DataTable
-            Dim Item As String = ""
             Dim i As Integer = 0
-            Dim pQuery As New PatientQueryBLL()
-            Dim Patient As New PatientBLL()
 
             Dim SBpending As New StringBuilder
-            Dim treAmt = 0.0
 
-            Dim dtHosInfo As New HospitalDto
+            Dim dtHosInfo As HospitalDto
             Dim hBll As New HospitalBLL
             Dim cri As New Criteria
             Dim isDatatable As Boolean
@@ -347,16 +326,13 @@ Partial Class IP_DischargeEntry
                     Next
                     SBpending.AppendLine("      <tr ><td colspan='5'><div style='width:100%;border: 1px solid;'></div></td></tr>")
                     SBpending.AppendLine("        </tbody></table>")
-                    Item = Item.Replace("[item List]", SBpending.ToString)
                     ptVisit.InnerHtml = SBpending.ToString
                 Else
                     SBpending.AppendLine("        </tbody></table>")
-                    Item = Item.Replace("[item List]", SBpending.ToString)
                     ptVisit.InnerHtml = SBpending.ToString
                 End If
             Else
                 SBpending.AppendLine("        </tbody></table>")
-                Item = Item.Replace("[item List]", SBpending.ToString)
                 ptVisit.InnerHtml = SBpending.ToString
             End If
         Catch ex As Exception

@@ -10,13 +10,6 @@ Imports Cylaza.Mediware.CAS.Core
 
 Partial Class IP_DischargeEntry
     Inherits System.Web.UI.Page
-#Region "Variables and Property"
-#End Region
-
-#Region "PageObjectGenerator Generated Nested Page Controls"
-
-#End Region
-
 #Region "Page Functions"
     ''' <summary>
     ''' Builds a DeathEntryDto from the admission row for HdIpno and the two date boxes, and sets
@@ -26,9 +19,7 @@ Partial Class IP_DischargeEntry
     Private Function LoadPatientDetails() As DeathEntryDto
         Dim tDeathEntryDto As DeathEntryDto
         Dim _admissionDate As String
-        Dim _IpMasterBll As IPAdmissionBLL
         Try
-            _IpMasterBll = New IPAdmissionBLL
             tDeathEntryDto = New DeathEntryDto()
             _admissionDate = ""
             ' The RM lookup uses the IpNo field, while the admission lookup below uses

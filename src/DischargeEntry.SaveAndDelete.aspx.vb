@@ -33,19 +33,13 @@ Partial Class IP_DischargeEntry
             Dim DrSlno As String
             Dim DischargeStartFromOP As String
             Dim _registrationBLL As RegistrationBLL
-            Dim objGenFun As New GenFunction
             Dim Status As Boolean
             hfeditpatient.Value = "delete"
-            Dim statusValue As String = DdlStatus.SelectedValue
-            Dim UsCode As String = CType(Session("UserCode"), String)
-            Dim HoCode As String = CType(Session("HoCode"), String)
+            Dim UsCode As String = Session("UserCode")
+            Dim HoCode As String = Session("HoCode")
             Dim Ipno As String = HdIpno.Value
-            Dim Sl As String = HdSlno.Value
-            Dim PDate As String = txtDate.Value
             Dim dtPharReq As New DataTable
-            Dim RQ_NO As String = ""
             Dim Billed As String = ""
-            Dim dtPharReqStatus As New DataTable
             hfeditpatient.Value = "Delete"
             dtPharReq = _DischargeEntryBLL.CheckIsBilled(Ipno)
             If dtPharReq.Rows.Count > 0 Then
@@ -138,7 +132,6 @@ Partial Class IP_DischargeEntry
                 CleanRequestNo = IIf(IsDBNull(dtPharReq.Rows(0)("REQ_NO")), "", dtPharReq.Rows(0)("REQ_NO"))
                 If CleanStatus = "C" Then
                     _genFun.RunScript(Me, "ShowBedStatusDialog();", True)
-                ElseIf CleanStatus = "C" Then
                 End If
             End If
 
@@ -208,26 +201,22 @@ Partial Class IP_DischargeEntry
             Dim BilledName As String
             Dim _registrationBLL As RegistrationBLL
             Dim Status As String = ""
-            Dim objGenFun As New GenFunction
             Const dateFormat As String = "dd/MM/yyyy hh:mm:ss tt"
             Dim deathDate As Date
             Dim PatientDeath As DateTime
-            Dim AdmnD As Date
             Dim pdischargedate As Date
             Dim occupyDate As Date
             Dim iRow As Integer
             Dim iFor As Integer
             Dim iCol As Integer
             Dim statusValue As String = DdlStatus.SelectedValue
-            Dim UsCode As String = CType(Session("UserCode"), String)
-            Dim HoCode As String = CType(Session("HoCode"), String)
+            Dim UsCode As String = Session("UserCode")
+            Dim HoCode As String = Session("HoCode")
             Dim Ipno As String = HdIpno.Value
             Dim Sl As String = HdSlno.Value
             Dim dtPharReq As New DataTable
-            Dim RQ_NO As String = ""
             Dim id_status As String
             Dim Billed As String = ""
-            Dim dtPharReqStatus As New DataTable
             Dim Rlstype As String
 
             If txtPatientNo.Value = "" Then
@@ -274,7 +263,6 @@ Partial Class IP_DischargeEntry
                     txtDate.Focus()
                     Exit Sub
                 End If
-                _genFun.ConvertToDate(txtAdmissionDate.Value, AdmnD, dateFormat)
                 _genFun.ConvertToDate(txtDate.Value, pdischargedate, dateFormat)
                 If hfgracedays.Value = "" Then
                     hfgracedays.Value = "0"
@@ -442,23 +430,20 @@ Partial Class IP_DischargeEntry
             End If
 
 
-            DeathEntryDet = New DeathEntryDto()
             DeathEntryDet = LoadPatientDetails()
-            UsCode = CType(Session("UserCode"), String)
-            HoCode = CType(Session("HoCode"), String)
             Dim dtpDischargeDate As Date
             _genFun.ConvertToDate(txtDate.Value.Trim, dtpDischargeDate, dateFormat)
 
             Dim saveResult As String
             saveResult = _DischargeEntryBLL.SaveDischargeEntry(DeathEntryDet, statusValue, UsCode, Ipno, Sl, dtpDischargeDate, hfdocode.Value, hfbdcode.Value, HoCode, isedit, txtPatientNo.Value, hdnreason.Value)
             If saveResult = "" Then
-                objGenFun.RunScript(Me, "ShowError('Info','Data saved successfully');", False)
+                _genFun.RunScript(Me, "ShowError('Info','Data saved successfully');", False)
                 txtDate.Disabled = False
                 DdlStatus.Enabled = True
                 btDelete.Enabled = False
                 If mode = "DischargeRequisition" Then
                     ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), DateTime.Now.ToString("yyyyMMddHHmmss") & Rnd(1500), "window.parent.$('#CallingPageDiv').dialog('close')", True)
-                    objGenFun.RunScript(Me, "redirectToPage();", False)
+                    _genFun.RunScript(Me, "redirectToPage();", False)
                 End If
                 ClearFields()
                 txtPatientNo.Value = ""

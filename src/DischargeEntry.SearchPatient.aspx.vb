@@ -27,7 +27,6 @@ Partial Public Class IP_DischargeEntry
             ptVisit.Visible = False
             PatientDetails.Visible = True
 
-            Dim rBLL As New PatientBLL
             If ptno <> "" Then
                 ' The normalized number is written back to the box, and every later lookup uses
                 ' that form.
@@ -80,7 +79,7 @@ Partial Public Class IP_DischargeEntry
             End If
             ' The invariant culture fixes the day-first date and the AM/PM marker, giving the
             ' "dd/MM/yyyy hh:mm:ss tt" pattern whatever the server locale.
-            txtDate.Value = Convert.ToDateTime(Date.Now).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " " & Date.Now.ToString("hh:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture)
+            txtDate.Value = Date.Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " " & Date.Now.ToString("hh:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture)
 
             LoadData(ipno)
             BindRequisitionTreeview()
@@ -104,8 +103,6 @@ Partial Public Class IP_DischargeEntry
         Try
             Dim menuBll As MenuBLL = New MenuBLL()
             Dim ds As DataTable = New DataTable()
-            Dim html As New StringBuilder
-            Dim status As String = ""
             ds = menuBll.GetUserMenuData(Session("HoCode"), Session("UserCode"), Session("UserName"), "IP", "S", "")
 
             Dim urdto As New UserRightsDto

@@ -8,10 +8,6 @@ Partial Class IP_DischargeEntry
 
     Inherits System.Web.UI.Page
 
-#Region "BL Objects Declaration"
-
-#End Region
-
 #Region "Controls"
 
     Protected WithEvents txtSalutation As System.Web.UI.HtmlControls.HtmlInputText
@@ -47,14 +43,9 @@ Partial Class IP_DischargeEntry
             Dim dtRequestedDetails As New DataTable
             Dim dtSurgeryDetails As New DataTable
             Dim dtScheduledDetails As New DataTable
-            Dim tmpHTML As String = ""
 
-            Dim VisitPackages As Integer = 0
-            Dim ptInfoBll As New PatientQueryBLL()
-            Dim ptsearch As New PatientBLL()
             Dim SBsurgery As New StringBuilder()
-            Dim NetAmount As Double = 0.00
-            Dim _HospitalDto As New HospitalDto()
+            Dim _HospitalDto As HospitalDto
             Dim _hospitalBll As New HospitalBLL()
             Dim _Criteria As New Criteria()
             _HospitalDto = _hospitalBll.Retrieve(_Criteria)(0)
@@ -92,7 +83,6 @@ Partial Class IP_DischargeEntry
 
                 Dim colnstatus As String = ""
                 Dim priority As String = ""
-                Dim searchResult As String
                 Dim billno As String = ""
 
                 colnstatus = ""
@@ -108,7 +98,6 @@ Partial Class IP_DischargeEntry
 
                 SBsurgery.Append("")
 
-                searchResult = ""
 
                 If dtRequestedDetails.Rows.Count > 0 Then
 
@@ -151,7 +140,6 @@ Partial Class IP_DischargeEntry
                 SBsurgery.AppendLine("      <tr ><td colspan='5'><div style='width:100%;border: 1px solid;'></div></td></tr>")
                 SBsurgery.AppendLine("        </tbody></table>")
 
-                tmpHTML = tmpHTML.Replace("[item List]", SBsurgery.ToString())
                 ptVisit.InnerHtml = SBsurgery.ToString()
             ElseIf survalue = "SrReq" Or survalue = "Srack" Then
                 If (dtRequestedDetails.Rows.Count > 0) Then
@@ -159,7 +147,6 @@ Partial Class IP_DischargeEntry
 
                     Dim colnstatus As String = ""
                     Dim priority As String = ""
-                    Dim searchResult As String
                     Dim billno As String = ""
 
                     colnstatus = ""
@@ -173,7 +160,6 @@ Partial Class IP_DischargeEntry
 
                     SBsurgery.Append("")
 
-                    searchResult = ""
 
 
                     SBsurgery.AppendLine("<h1 style='font-size: 17px;margin-top: 1%;margin-left: 1%;'> Surgery Requisition Details</h1>")
@@ -199,7 +185,6 @@ Partial Class IP_DischargeEntry
 
                     SBsurgery.AppendLine("        </tbody></table>")
 
-                    tmpHTML = tmpHTML.Replace("[item List]", SBsurgery.ToString())
                     ptVisit.InnerHtml = SBsurgery.ToString()
                 Else
 
@@ -219,7 +204,6 @@ Partial Class IP_DischargeEntry
 
                 Dim colnstatus As String = ""
                 Dim priority As String = ""
-                Dim searchResult As String
                 Dim billno As String = ""
 
                 colnstatus = ""
@@ -235,7 +219,6 @@ Partial Class IP_DischargeEntry
 
                 SBsurgery.Append("")
 
-                searchResult = ""
 
                 'If Surgery Scheduled and prerequisite acknowledged or only Prerequisite acknowledged then retrieve below data
 
@@ -278,7 +261,6 @@ Partial Class IP_DischargeEntry
                 SBsurgery.AppendLine("      <tr ><td colspan='5'><div style='width:100%;border: 1px solid;'></div></td></tr>")
                 SBsurgery.AppendLine("        </tbody></table>")
 
-                tmpHTML = tmpHTML.Replace("[item List]", SBsurgery.ToString())
                 ptVisit.InnerHtml = SBsurgery.ToString()
 
             ElseIf survalue = "SrCan" Then
@@ -293,7 +275,6 @@ Partial Class IP_DischargeEntry
 
                 Dim colnstatus As String = ""
                 Dim priority As String = ""
-                Dim searchResult As String
                 Dim billno As String = ""
 
                 colnstatus = ""
@@ -307,7 +288,6 @@ Partial Class IP_DischargeEntry
 
                 SBsurgery.Append("")
 
-                searchResult = ""
 
                 If dtRequestedDetails.Rows.Count > 0 Then
 
@@ -331,7 +311,6 @@ Partial Class IP_DischargeEntry
                     SBsurgery.AppendLine("      <tr ><td colspan='5'><div style='width:100%;border: 1px solid;'></div></td></tr>")
                     SBsurgery.AppendLine("        </tbody></table>")
 
-                    tmpHTML = tmpHTML.Replace("[item List]", SBsurgery.ToString())
                     ptVisit.InnerHtml = SBsurgery.ToString()
                 End If
 

@@ -40,7 +40,7 @@ Partial Class IP_DischargeEntry
             If Not IsPostBack Then
                 ' Day-first date with a 12-hour time and AM/PM marker, formatted with the
                 ' invariant culture so server locale cannot change it.
-                txtDate.Value = Convert.ToDateTime(DateTime.Now).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " " & DateTime.Now.ToString("hh:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture)
+                txtDate.Value = DateTime.Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " " & DateTime.Now.ToString("hh:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture)
                 ' A missing parameter is Nothing, which equals "" in Visual Basic, so this branch
                 ' is skipped.
                 If Request("IpAdmissNo") <> "" Then
@@ -150,9 +150,6 @@ Partial Class IP_DischargeEntry
 
             Else
 
-                If (tvwDischarge.SelectedNode.Text = "Pending") Then
-
-                End If
                 strstatus = tvwDischarge.SelectedNode.Parent.Parent.Value
                 hfcantext.Value = strstatus
             End If
@@ -302,8 +299,6 @@ Partial Class IP_DischargeEntry
             Dim dischargeIpNo As String = ""
             Dim strdmcslno As String = ""
             Dim deathslno As String = ""
-            Dim strno As String = ""
-            strno = txtPatientSearch.Value
             Dim patientNo As String = txtPatientSearch.Value
             ' The converted number is written back so the search and discharge lookup below use
             ' the same form.

@@ -17,19 +17,11 @@ Partial Class IP_DischargeEntry
     ''' </summary>
     Protected Sub btdelpt_ServerClick(sender As Object, e As EventArgs) Handles btdelpt.ServerClick
         Try
-            Dim _log As String = ""
-            Dim genFun As New GenFunction
             hfeditpatient.Value = "delete"
-            Dim status As String = DdlStatus.SelectedValue
             Dim str_UserCode As String = Session("UserCode")
             Dim str_hocode As String = Session("HoCode")
             Dim str_ipno As String = HdIpno.Value
             Dim str_slno As String = HdSlno.Value
-            Dim str_date As String = txtDate.Value
-            Dim _dsSummarydt As New DataTable
-            Dim str_Summary As String = ""
-            Dim str_disgnosis As String = ""
-            Dim _dsSymptoms As New DataTable
             ' This second assignment is the one that stays, so the page is left with "Delete" with
             ' a capital D.
             hfeditpatient.Value = "Delete"
@@ -48,8 +40,6 @@ Partial Class IP_DischargeEntry
             ' is recorded as "patients request".
             oApplogDto.APC_REASON = hdnreason.Value.Replace("'", "")
             oApplogDto.apc_mhcode = Session("HoCode").ToString()
-            ' This uses the _genFun field, not the local genFun. The field must be assigned before
-            ' this handler runs, since the Catch block also logs through it.
             oApplogDto.APC_MACHINE = _genFun.GetClientIPAddress()
             ' In ASP.NET this is the account the server process runs under, not the web user. The
             ' web user is recorded in US_CODE.
@@ -64,7 +54,7 @@ Partial Class IP_DischargeEntry
             ' The string "true" converts to Boolean True for this comparison, so this tests the
             ' flag returned by the delete.
             If _queryStatus = "true" Then
-                genFun.RunScript(Me, "ShowError('Info','Data Deleted Successfully');", False)
+                _genFun.RunScript(Me, "ShowError('Info','Data Deleted Successfully');", False)
                 ClearFields()
                 txtPatientNo.Value = ""
                 BindRequisitionTreeview()
@@ -72,7 +62,7 @@ Partial Class IP_DischargeEntry
             Else
                 ' The key joins a timestamp with a random number, so each warning gets its own
                 ' key. A repeated type and key pair would be ignored by ScriptManager.
-                ScriptManager.RegisterClientScriptBlock(Me, Me.GetType, (DateTime.Now.ToString("yyyyMMddHHmmss") & CStr(Rnd(1500))), "ShowError('Warning','Data cannot be saved')", True)
+                ScriptManager.RegisterClientScriptBlock(Me, Me.GetType, DateTime.Now.ToString("yyyyMMddHHmmss") & Rnd(1500), "ShowError('Warning','Data cannot be saved')", True)
             End If
         Catch ex As Exception
             ' The exception is logged and swallowed, so the user sees no message.
@@ -90,7 +80,6 @@ Partial Class IP_DischargeEntry
             ClearFields()
             Dim _ipAdmissionBLL As New IPAdmissionBLL
             Dim _registrationBLL As RegistrationBLL
-            Dim _DeathEntryDto As New DeathEntryDto
             If ipno = "" Then
                 HdIpno.Value = _ipAdmissionBLL.getipno(txtPatientNo.Value, Session("HoCode"))
             Else
@@ -118,19 +107,15 @@ Partial Class IP_DischargeEntry
                 txtOccupation.Value = IIf(IsDBNull(_dt.Rows(0)("OCC_DESC")), "", (_dt.Rows(0)("OCC_DESC")))
                 txtPhone.Value = IIf(IsDBNull(_dt.Rows(0)("ptc_mobile")), "", (_dt.Rows(0)("ptc_mobile")))
                 txtDoctor.Text = IIf(IsDBNull(_dt.Rows(0)("DOC_NAME")), "", (_dt.Rows(0)("DOC_NAME")))
-                _DeathEntryDto.DRC_ADDOCODE = IIf(IsDBNull(_dt.Rows(0)("DO_CODE")), "", (_dt.Rows(0)("DO_CODE")))
                 hfdocode.Value = IIf(IsDBNull(_dt.Rows(0)("DO_CODE")), "", (_dt.Rows(0)("DO_CODE")))
                 txtCategory.Text = IIf(IsDBNull(_dt.Rows(0)("RCC_DESC")), "", (_dt.Rows(0)("RCC_DESC")))
                 txtBed.Text = IIf(IsDBNull(_dt.Rows(0)("BDC_NO")), "", (_dt.Rows(0)("BDC_NO")))
-                _DeathEntryDto.BD_CODE = IIf(IsDBNull(_dt.Rows(0)("BD_CODE")), "", (_dt.Rows(0)("BD_CODE")))
                 hfbdcode.Value = IIf(IsDBNull(_dt.Rows(0)("BD_CODE")), "", (_dt.Rows(0)("BD_CODE")))
                 txtReason.Text = IIf(IsDBNull(_dt.Rows(0)("RSC_DESC")), "", (_dt.Rows(0)("RSC_DESC")))
                 ' HdIpno is replaced with the IP_NO stored on the admission row.
                 HdIpno.Value = IIf(IsDBNull(_dt.Rows(0)("IP_NO")), "", (_dt.Rows(0)("IP_NO")))
-                _DeathEntryDto.IP_No = IIf(IsDBNull(_dt.Rows(0)("IP_NO")), "", (_dt.Rows(0)("IP_NO")))
                 txtPincode.Value = IIf(IsDBNull(_dt.Rows(0)("PTC_LOPIN")), "", (_dt.Rows(0)("PTC_LOPIN")))
                 txtCategory.Text = IIf(IsDBNull(_dt.Rows(0)("RCC_DESC")), "", (_dt.Rows(0)("RCC_DESC")))
-                _DeathEntryDto.PTC_LOADD4 = IIf(IsDBNull(_dt.Rows(0)("PTC_LOADD4")), "", (_dt.Rows(0)("PTC_LOADD4")))
                 hfRoomCategory.Value = IIf(IsDBNull(_dt.Rows(0)("RC_CODE")), "", (_dt.Rows(0)("RC_CODE")))
                 txtBed2.Text = IIf(IsDBNull(_dt.Rows(0)("NSC_DESC")), "", (_dt.Rows(0)("NSC_DESC")))
                 hfnscode.Value = IIf(IsDBNull(_dt.Rows(0)("NS_CODE")), "", (_dt.Rows(0)("NS_CODE")))
@@ -140,7 +125,7 @@ Partial Class IP_DischargeEntry
                 ' culture keeps the slashes and the AM/PM marker the same whatever the server
                 ' culture; 14:30 shows as "02:30:00 PM" after the date.
                 If IsDBNull(_dt.Rows(0)("ipd_disc")) Then
-                    txtDate.Value = Convert.ToDateTime(DateTime.Now).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) + " " + DateTime.Now.ToString("hh:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture)
+                    txtDate.Value = DateTime.Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) + " " + DateTime.Now.ToString("hh:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture)
 
                 Else
                     txtDate.Value = _dt.Rows(0)("ipd_disc")

@@ -38,17 +38,14 @@ Partial Public Class IP_DischargeEntry
     Dim ptNo As String = ""
     Private _dt As DataTable = New DataTable
     Dim _DischargeEntryBLL As DischargeEntryBLL = New DischargeEntryBLL
-    Dim res As String = ""
     Dim mode As String = ""
     Dim _genFun As GenFunction = New GenFunction
-    Dim _GenFunction As GenFunction = New GenFunction
     Dim _appSetting As New AppSettings
     Dim isedit As Boolean = False
     Dim phname As String = ""
     Dim ddate As String = ""
     Dim usname As String = ""
     Dim outlname As String = ""
-    Dim flag As Integer = 0
 
     ''' <summary>
     ''' The field initializers above run as part of this constructor, so each request gets its own

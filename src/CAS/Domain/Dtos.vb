@@ -55,7 +55,4 @@ Namespace Cylaza.Mediware.CAS.Domain
     Public Class Criteria
     End Class
 
-    Public Class PatientQueryBLL
-    End Class
-
 End Namespace
