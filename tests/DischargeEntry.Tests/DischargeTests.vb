@@ -1,6 +1,6 @@
 Imports System.Globalization
 
-''' <summary>Jobs 7 to 10: saving a discharge, editing and deleting a saved one, and the status Expired.</summary>
+''' <summary>Saving a discharge, editing and deleting a saved one, and the status Expired.</summary>
 Public Class DischargeTests
 
     Private Shared Function PageTime(ByVal time As Date) As String

@@ -1,6 +1,6 @@
 Imports System.Globalization
 
-''' <summary>Jobs 1 to 4: opening the page, from a requisition or from death entry, and loading a patient.</summary>
+''' <summary>Opening the page, from a requisition or from death entry, and loading a patient.</summary>
 Public Class OpenAndLoadTests
 
     <Fact>

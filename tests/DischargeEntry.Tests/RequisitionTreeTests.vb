@@ -1,4 +1,4 @@
-''' <summary>Jobs 5 and 6: the requisition tree, a request's details, and cancelling a pending request.</summary>
+''' <summary>The requisition tree, a request's details, and cancelling a pending request.</summary>
 Public Class RequisitionTreeTests
 
     <Fact>
